@@ -1,0 +1,6 @@
+Public Class frmSales
+    Inherits System.Windows.Forms.Form
+
+    Public Sub LoadWindow(ByVal _VchType As String, Optional ByVal _EditMode As Boolean = False, Optional ByVal _RefId As Integer = 0)
+    End Sub
+End Class

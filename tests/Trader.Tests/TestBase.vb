@@ -1,0 +1,83 @@
+Imports System.IO
+Imports System.Reflection
+Imports MySqlConnector
+
+<Assembly: Apartment(Threading.ApartmentState.STA)>
+
+''' <summary>
+''' Before each test: the database back to its seed rows, the program started as Sub Main does
+''' and frmMain shown. While a test runs, message boxes are closed and their text kept, and a
+''' dialog of an expected type is handed to the test's action.
+''' </summary>
+Public MustInherit Class TestBase
+    Protected Messages As New List(Of String)
+    Private Dialogs As New Dictionary(Of Type, Action(Of Form))
+    Private WithEvents Watcher As New Timer With {.Interval = 50}
+
+    Protected ReadOnly Property Main As frmMain
+        Get
+            Return Trader.My.MyProject.Forms.frmMain
+        End Get
+    End Property
+
+    <SetUp>
+    Public Sub StartProgram()
+        If cn IsNot Nothing Then cn.Close()
+        mdlMain.Start()
+        Dim sql As String = File.ReadAllText(Path.Combine(TestContext.CurrentContext.TestDirectory, "Trader.sql"))
+        Using cmd As New MySqlCommand("DROP DATABASE IF EXISTS trader; CREATE DATABASE trader; USE trader;" & vbLf & sql, cn)
+            cmd.ExecuteNonQuery()
+        End Using
+        cn.Close()
+        mdlMain.Start()
+        Main.Show()
+        Messages.Clear()
+        Dialogs.Clear()
+        Watcher.Start()
+    End Sub
+
+    <TearDown>
+    Public Sub CloseWindows()
+        Watcher.Stop()
+        For Each f As Form In Main.MdiChildren
+            f.Dispose()
+        Next
+    End Sub
+
+    Private Sub Watcher_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles Watcher.Tick
+        For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
+            If f.GetType().Name = "MessageBoxForm" Then
+                Messages.Add(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f))
+                f.Close()
+            ElseIf Dialogs.ContainsKey(f.GetType()) AndAlso f.Visible Then
+                Dim Act As Action(Of Form) = Dialogs(f.GetType())
+                Dialogs.Remove(f.GetType())
+                Act(f)
+            End If
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Runs the action on the next window of type T that is shown while the test waits.
+    ''' </summary>
+    Protected Sub OnDialog(Of T As Form)(ByVal Act As Action(Of T))
+        Dialogs(GetType(T)) = Sub(f) Act(DirectCast(f, T))
+    End Sub
+
+    ''' <summary>
+    ''' Raises KeyDown on the control, as a key press does.
+    ''' </summary>
+    Protected Sub Press(ByVal c As Control, ByVal Key As Keys)
+        GetType(Control).GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, New Object() {New KeyEventArgs(Key)})
+    End Sub
+
+    Protected Function Query(ByVal sql As String) As DataTable
+        Return New clsdbConnect("").GetDataTable(sql, False)
+    End Function
+
+    Protected Function Scalar(ByVal sql As String) As Object
+        Using cmd As New MySqlCommand(sql, cn)
+            Return cmd.ExecuteScalar()
+        End Using
+    End Function
+End Class
