@@ -4,7 +4,6 @@
 ' headers); column 0 is the fixed column (row numbers when DisplayRowNumber). Every cell keeps its
 ' text as a String; a column's FormatString changes only how the text is shown.
 Imports System.Globalization
-Imports System.Diagnostics
 Imports System.Text.RegularExpressions
 
 Namespace FlexCell
@@ -66,7 +65,6 @@ Namespace FlexCell
         Private suppressChar As Boolean
         Private lastKey As Message
         Private lastKeyResult As Boolean
-        Private ReadOnly lastKeyTime As Stopwatch = Stopwatch.StartNew()
         Private ReadOnly hooked As New List(Of Control)
 
         Public Event CellChange(sender As Object, e As CellChangeEventArgs)
@@ -528,13 +526,12 @@ Namespace FlexCell
         ''' </summary>
         Protected Overrides Function ProcessKeyPreview(ByRef m As Message) As Boolean
             If MyBase.ProcessKeyPreview(m) OrElse IsDisposed Then Return True
-            If m.Msg = WM_CHAR OrElse m.Msg = WM_KEYDOWN Then Console.WriteLine("PREVIEW " & m.ToString() & vbLf & Environment.StackTrace)
-            ' Mono hands some key messages on to an inner control (ComboBox to its TextBox), so the
-            ' same message can pass twice in a row: the second time it gets the first answer.
+            ' Mono hands some key messages on to another window (DataGridView to its editing
+            ' TextBox, ComboBox to its inner TextBox), so the same message passes twice in a row:
+            ' the second time it gets the first answer.
             If m.Msg = lastKey.Msg AndAlso m.WParam = lastKey.WParam AndAlso m.LParam = lastKey.LParam AndAlso
-                lastKeyTime.ElapsedMilliseconds < 20 Then Return lastKeyResult
+                m.HWnd <> lastKey.HWnd Then Return lastKeyResult
             lastKey = m
-            lastKeyTime.Restart()
             lastKeyResult = RaiseKey(m)
             Return lastKeyResult
         End Function
