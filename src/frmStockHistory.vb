@@ -498,6 +498,7 @@ Public Class frmStockHistory
             pb.Visible = True
             lblStatus.Visible = True
             pb.Maximum = dtTotalRows
+            pb.Value = 0
             Dim ReacordCounter As Integer = 0
             grd.Rows = 2
             Dim iRow As Integer
