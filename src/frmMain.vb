@@ -90,6 +90,9 @@ Public Class frmMain
 
     Private Sub ShowChild(ByVal fm As Form)
         fm.MdiParent = Me
+        ' Mono makes a child's handle only after its Load; made here first, a worker started in
+        ' Load (Stock History's item list) finds that it must Invoke.
+        Dim ChildHandle As IntPtr = fm.Handle
         fm.Show()
         fm.Activate()
     End Sub

@@ -1153,12 +1153,14 @@ Public Class frmProduction
     End Sub
     Sub BarcodePrint()
         Dim filename As String = Application.StartupPath & "\Resources\BarcodeTemplate.ini"
-        If Not Directory.Exists("C:\TSDATA\Data") Then
-            Directory.CreateDirectory("C:\TSDATA\Data")
+        ' A drive letter is no path under Mono; there the folder sits beside the program.
+        Dim DataDir As String = If(Path.DirectorySeparatorChar = "\"c, "C:\TSDATA\Data", Application.StartupPath & "\TSDATA\Data")
+        If Not Directory.Exists(DataDir) Then
+            Directory.CreateDirectory(DataDir)
         End If
         ' The output file is created before the template is checked, so a missing template still
         ' writes an empty file and sends it to the printer.
-        Dim fInvoice As StreamWriter = New StreamWriter("C:\TSDATA\Data\BarcodePrint.txt")
+        Dim fInvoice As StreamWriter = New StreamWriter(DataDir & "\BarcodePrint.txt")
         If File.Exists(filename) Then
             Dim lines() As String = File.ReadAllLines(filename)
 
@@ -1278,7 +1280,7 @@ Public Class frmProduction
         fInvoice.Close()
         fInvoice.Dispose()
         Dim lineprinter As New clsLinePrinter
-        lineprinter.BillPrint(cboPrinter.Text, "C:\TSDATA\Data\BarcodePrint.txt")
+        lineprinter.BillPrint(cboPrinter.Text, DataDir & "\BarcodePrint.txt")
     End Sub
 
     Private Sub grd_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles grdFG.MouseClick

@@ -4,10 +4,6 @@ Imports NPOI.HSSF.UserModel
 Public Class StockHistoryTests
     Inherits TestBase
 
-    Private Sub Exec(ByVal sql As String, ByVal ParamArray Values() As Object)
-        Assert.AreEqual(1, New clsdbConnect("").ExecuteQuery(sql, Values), sql)
-    End Sub
-
     Private Sub AddItems()
         Exec("INSERT INTO [tblItemMaster] ([ItemID],[ItemCode],[ItemName],[Active]) VALUES (1,'A1','SUGAR','True')")
         Exec("INSERT INTO [tblItemMaster] ([ItemID],[ItemCode],[ItemName],[Active]) VALUES (2,'B1','SALT','True')")
@@ -23,10 +19,11 @@ Public Class StockHistoryTests
     ''' Opens Stock History from the menu and waits for its item list.
     ''' </summary>
     Private Function Open() As frmStockHistory
+        Dim Before() As Form = Main.MdiChildren
         Main.StockHistoryMenuItem.PerformClick()
-        Dim fm As frmStockHistory = Main.MdiChildren.OfType(Of frmStockHistory)().Last()
+        Dim fm As frmStockHistory = Main.MdiChildren.OfType(Of frmStockHistory)().First(Function(f) Not Before.Contains(f))
         Dim Limit As Date = Now.AddSeconds(10)
-        Do While fm.cboItemCode.Items.Count = 0 AndAlso Now < Limit
+        Do While (fm.bw.IsBusy OrElse fm.cboItemCode.Items.Count = 0) AndAlso Now < Limit
             Application.DoEvents()
         Loop
         Return fm

@@ -30,7 +30,12 @@ Public MustInherit Class TestBase
         End Using
         cn.Close()
         mdlMain.Start()
+        Try
+            DeleteSetting("BRARIMEX")
+        Catch ex As Exception
+        End Try
         Main.Show()
+        Application.DoEvents()
         Messages.Clear()
         Dialogs.Clear()
         Watcher.Start()
@@ -42,6 +47,7 @@ Public MustInherit Class TestBase
         For Each f As Form In Main.MdiChildren
             f.Dispose()
         Next
+        Application.DoEvents()
     End Sub
 
     Private Sub Watcher_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles Watcher.Tick
@@ -69,6 +75,29 @@ Public MustInherit Class TestBase
     ''' </summary>
     Protected Sub Press(ByVal c As Control, ByVal Key As Keys)
         GetType(Control).GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, New Object() {New KeyEventArgs(Key)})
+    End Sub
+
+    ''' <summary>
+    ''' Chooses the item with that text in a grid's ComboBox cell, as a pick from its list does.
+    ''' </summary>
+    Protected Sub Pick(ByVal g As FlexCell.Grid, ByVal Row As Integer, ByVal Col As Integer, ByVal Text As String)
+        g.Cell(Row, Col).SetFocus()
+        Dim cb As FlexCell.ComboBox = g.ComboBox(Col)
+        cb.SelectedIndex = cb.FindStringExact(Text)
+        GetType(ComboBox).GetMethod("OnSelectionChangeCommitted", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(cb, New Object() {EventArgs.Empty})
+    End Sub
+
+    ''' <summary>
+    ''' Types the text into a grid cell: the cell takes it and the grid raises KeyUp.
+    ''' </summary>
+    Protected Sub Type(ByVal g As FlexCell.Grid, ByVal Row As Integer, ByVal Col As Integer, ByVal Text As String)
+        g.Cell(Row, Col).SetFocus()
+        g.Cell(Row, Col).Text = Text
+        GetType(Control).GetMethod("OnKeyUp", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(g, New Object() {New KeyEventArgs(Keys.D0)})
+    End Sub
+
+    Protected Sub Exec(ByVal sql As String, ByVal ParamArray Values() As Object)
+        Assert.AreEqual(1, New clsdbConnect("").ExecuteQuery(sql, Values), sql)
     End Sub
 
     Protected Function Query(ByVal sql As String) As DataTable
