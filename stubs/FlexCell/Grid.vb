@@ -53,7 +53,7 @@ Namespace FlexCell
         Private Const WM_KEYDOWN As Integer = &H100, WM_KEYUP As Integer = &H101, WM_CHAR As Integer = &H102
         Private Const WM_SYSKEYDOWN As Integer = &H104, WM_SYSKEYUP As Integer = &H105
 
-        Private WithEvents dgv As New DataGridView
+        Private WithEvents dgv As New InnerGrid
         Private WithEvents datePicker As DateTimePicker
         Private mDefaultFont As Font
         Private mDisplayRowNumber As Boolean
@@ -525,16 +525,30 @@ Namespace FlexCell
         ''' Grid's KeyDown, KeyUp and KeyPress; a handled key goes no further.
         ''' </summary>
         Protected Overrides Function ProcessKeyPreview(ByRef m As Message) As Boolean
-            If MyBase.ProcessKeyPreview(m) OrElse IsDisposed Then Return True
-            ' Mono hands some key messages on to another window (DataGridView to its editing
-            ' TextBox, ComboBox to its inner TextBox), so the same message passes twice in a row:
-            ' the second time it gets the first answer.
-            If m.Msg = lastKey.Msg AndAlso m.WParam = lastKey.WParam AndAlso m.LParam = lastKey.LParam AndAlso
-                m.HWnd <> lastKey.HWnd Then Return lastKeyResult
+            If IsDisposed Then Return True
+            ' A message comes twice in a row: first from InnerGrid, before the DataGridView's own
+            ' keys, then on its way up; Mono also hands some on to another window (DataGridView to
+            ' its editing TextBox, ComboBox to its inner TextBox). The second time it gets the
+            ' first answer.
+            If m.Msg = lastKey.Msg AndAlso m.WParam = lastKey.WParam AndAlso m.LParam = lastKey.LParam Then Return lastKeyResult
             lastKey = m
-            lastKeyResult = RaiseKey(m)
+            lastKeyResult = MyBase.ProcessKeyPreview(m) OrElse RaiseKey(m)
             Return lastKeyResult
         End Function
+
+        ''' <summary>
+        ''' The DataGridView keeps keys such as F2, Enter and Escape for its editing; the Grid, and
+        ''' the form's KeyPreview above it, see them first.
+        ''' </summary>
+        Private Class InnerGrid
+            Inherits DataGridView
+
+            Protected Overrides Function ProcessKeyPreview(ByRef m As Message) As Boolean
+                Dim g As Grid = TryCast(Parent, Grid)
+                If g IsNot Nothing AndAlso g.ProcessKeyPreview(m) Then Return True
+                Return MyBase.ProcessKeyPreview(m)
+            End Function
+        End Class
 
         Private Function RaiseKey(m As Message) As Boolean
             Dim code As Integer = CInt(m.WParam.ToInt64() And &HFFFF)
