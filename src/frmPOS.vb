@@ -1,6 +1,17 @@
+''' <summary>
+''' A POS bill, and the Cash Desk's caller. The Cash Desk writes the payment back late-bound into
+''' lblCash, lblCardAmount, lblUPIAmount, lblBankLedger and lblBalance (so they are Public) and
+''' sets isCashDesk, after which it opens on the amounts entered.
+''' </summary>
 Public Class frmPOS
-    Inherits System.Windows.Forms.Form
+    Public isCashDesk As Boolean
 
-    Public Sub LoadWindow(ByVal _VchType As String, Optional ByVal _EditMode As Boolean = False, Optional ByVal _RefId As Integer = 0)
+    Private Sub btnCashDesk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCashDesk.Click
+        ' A bill to the CASH ledger is paid in cash only: the "Cash" mode locks card and UPI.
+        Dim Mode As String = "Credit"
+        If txtParty.Text = "CASH" Then Mode = "Cash"
+        Dim cd As New frmCashDesk
+        cd.LoadWindow(Val(lblTotal.Text), isCashDesk, Mode, Me, Val(lblCash.Text), Val(lblCardAmount.Text), Val(lblBalance.Text), Val(lblUPIAmount.Text))
+        cd.ShowDialog()
     End Sub
 End Class

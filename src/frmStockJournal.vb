@@ -1,6 +1,7 @@
 Public Class frmStockJournal
-    Inherits System.Windows.Forms.Form
+    Inherits frmVoucher
 
-    Public Sub LoadWindow(ByVal _VchType As String, Optional ByVal _EditMode As Boolean = False, Optional ByVal _RefId As Integer = 0)
-    End Sub
+    Protected Overrides Function HeaderSQL() As String
+        Return "SELECT [VchNo],[VchDate],[Party] FROM [tblStockJournal] WHERE [VchId]=@p0"
+    End Function
 End Class
