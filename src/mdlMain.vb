@@ -143,6 +143,16 @@ Module mdlMain
         Next
     End Sub
 
+    Public Sub IMRowsAdd(ByVal ID As Integer, ByVal Name As String)
+        dtIM.Rows.Add(ID, Name)
+    End Sub
+
+    Public Sub IMRowsUpdate(ByVal ID As Integer, ByVal Name As String)
+        For Each dr As DataRow In dtIM.Select("[ItemID]=" & ID)
+            dr("ItemName") = Name
+        Next
+    End Sub
+
     ''' <summary>
     ''' Window settings kept per user, under the same application name as the forms' own
     ''' SaveSetting calls.
