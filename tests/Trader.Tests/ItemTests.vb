@@ -11,11 +11,6 @@ Public Class ItemTests
         Return fm
     End Function
 
-    Private Function OpenProduction() As frmProduction
-        Main.ProductionMenuItem.PerformClick()
-        Return Main.MdiChildren.OfType(Of frmProduction)().Last()
-    End Function
-
     ''' <summary>
     ''' Raises KeyPress on the control, as typing the character does.
     ''' </summary>
@@ -47,7 +42,7 @@ Public Class ItemTests
 
     <Test>
     Public Sub F3AndF4InProductionAddAndEditTheRowsItem()
-        Dim pr As frmProduction = OpenProduction()
+        Dim pr As frmProduction = OpenFromMenu(Of frmProduction)(Main.ProductionMenuItem)
         pr.grdFG.Cell(1, 4).SetFocus()
         Press(pr.grdFG, Keys.F3)
         Fill(Main.MdiChildren.OfType(Of frmItem)().Single(), "A1", "SUGAR")
@@ -73,7 +68,7 @@ Public Class ItemTests
         obj.ExecuteQuery("INSERT INTO [tblBatch] ([BatchId],[BatchCode],[ItemID],[ItemCode],[ItemName],[PRate],[Active]) VALUES (1,'B100',2,'B1','SALT',5,'True')")
         AdvancedSearch = True
         BarCode = True
-        Dim pr As frmProduction = OpenProduction()
+        Dim pr As frmProduction = OpenFromMenu(Of frmProduction)(Main.ProductionMenuItem)
         pr.grdFG.Cell(1, 4).SetFocus()
         Type(pr.grdFG, "S"c)
         Dim fs As frmItemSearch = Trader.My.MyProject.Forms.frmItemSearch

@@ -9,12 +9,6 @@ Public Class ProductionTests
         Exec("INSERT INTO [tblItemMaster] ([ItemID],[ItemCode],[ItemName],[PRate],[SRate],[MRP],[BarCodeType],[Expiry],[Active]) VALUES (3,'FG1','CAKE',100,150,160,'Normal','False','True')")
     End Sub
 
-    Private Function Open() As frmProduction
-        Dim Before() As Form = Main.MdiChildren
-        Main.ProductionMenuItem.PerformClick()
-        Return Main.MdiChildren.OfType(Of frmProduction)().First(Function(f) Not Before.Contains(f))
-    End Function
-
     ''' <summary>
     ''' Two raw materials (2 x RM1, 1.5 x RM2) and 3 x FG1, entered as a user does.
     ''' </summary>
@@ -30,7 +24,7 @@ Public Class ProductionTests
     <Test>
     Public Sub SavesANewVoucherAndIsReadyForTheNext()
         AddItems()
-        Dim fm As frmProduction = Open()
+        Dim fm As frmProduction = OpenFromMenu(Of frmProduction)(Main.ProductionMenuItem)
         Enter(fm)
         Assert.AreEqual({"FLOUR", "40"}, {fm.grdRM.Cell(1, 6).Text, fm.grdRM.Cell(1, 14).Text})
         Assert.AreEqual({"3.5", "3", "450.00"}, {fm.lblQtyOut.Text, fm.lblQtyIn.Text, fm.lblTotal.Text})
@@ -50,7 +44,7 @@ Public Class ProductionTests
     <Test>
     Public Sub RefusesWhatCannotBeSaved()
         AddItems()
-        Dim fm As frmProduction = Open()
+        Dim fm As frmProduction = OpenFromMenu(Of frmProduction)(Main.ProductionMenuItem)
         Press(fm, Keys.F2)
         Pick(fm.grdRM, 1, 5, "RM1")
         Pick(fm.grdFG, 1, 4, "FG1")
@@ -72,7 +66,7 @@ Public Class ProductionTests
         AddItems()
         Exec("INSERT INTO [tblBatch] ([BatchId],[BatchType],[AN],[BatchCode],[ItemID],[PRate],[SRate],[MRP],[Active]) VALUES (1,'Normal',1,'RB1',1,22,25,30,'True')")
         BarCode = True
-        Dim fm As frmProduction = Open()
+        Dim fm As frmProduction = OpenFromMenu(Of frmProduction)(Main.ProductionMenuItem)
         fm.grdRM.Cell(1, 4).SetFocus()
         fm.grdRM.Cell(1, 4).Text = "RB1"
         Assert.AreEqual({"1", "FLOUR", "1", "22.00"}, {fm.grdRM.Cell(1, 2).Text, fm.grdRM.Cell(1, 6).Text, fm.grdRM.Cell(1, 7).Text, fm.grdRM.Cell(1, 8).Text})
@@ -91,7 +85,7 @@ Public Class ProductionTests
     <Test>
     Public Sub BrowsingOpensASavedVoucherAndSavingReplacesItsRows()
         AddItems()
-        Dim fm As frmProduction = Open()
+        Dim fm As frmProduction = OpenFromMenu(Of frmProduction)(Main.ProductionMenuItem)
         Enter(fm)
         Press(fm, Keys.F2)
         fm.btnPrev.PerformClick()
@@ -108,7 +102,7 @@ Public Class ProductionTests
     <Test>
     Public Sub F8DeletesARowAndTheTotalsFollow()
         AddItems()
-        Dim fm As frmProduction = Open()
+        Dim fm As frmProduction = OpenFromMenu(Of frmProduction)(Main.ProductionMenuItem)
         Enter(fm)
         Pick(fm.grdFG, 2, 4, "FG1")
         Type(fm.grdFG, 2, 8, "1")
@@ -129,7 +123,7 @@ Public Class ProductionTests
         Directory.CreateDirectory(Application.StartupPath & "/Resources")
         File.Copy(Path.Combine(TestContext.CurrentContext.TestDirectory, "Resources/BarcodeTemplate.ini"), Application.StartupPath & "/Resources/BarcodeTemplate.ini", True)
         AddItems()
-        Dim fm As frmProduction = Open()
+        Dim fm As frmProduction = OpenFromMenu(Of frmProduction)(Main.ProductionMenuItem)
         Enter(fm)
         fm.PrintToolStripButton.PerformClick()
         fm.chkAutoPrint.Checked = True
@@ -146,7 +140,7 @@ Public Class ProductionTests
     Public Sub CalculationCountsMulTimesQtyAndSettingsAreRemembered()
         AddItems()
         Exec("INSERT INTO [tblEmployeeMaster] ([EmpID],[EmpCode],[Designation]) VALUES (1,'RAJU','SALES MAN')")
-        Dim fm As frmProduction = Open()
+        Dim fm As frmProduction = OpenFromMenu(Of frmProduction)(Main.ProductionMenuItem)
         fm.chkCalculation.Checked = True
         Assert.IsTrue(fm.grdFG.Column(7).Visible And fm.grdFG.Column(9).Visible)
         Pick(fm.grdFG, 1, 4, "FG1")
@@ -157,7 +151,7 @@ Public Class ProductionTests
         fm.chkAutoPrint.Checked = True
         fm.grdFG.Row(1).Delete()
         fm.Close()
-        fm = Open()
+        fm = OpenFromMenu(Of frmProduction)(Main.ProductionMenuItem)
         Assert.AreEqual({"RAJU", "True", "True"}, {fm.cboSalesMan.Text, fm.chkAutoPrint.Checked.ToString(), fm.chkCalculation.Checked.ToString()})
         Assert.IsTrue(fm.grdFG.Column(9).Visible)
     End Sub

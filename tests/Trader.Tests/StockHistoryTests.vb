@@ -19,9 +19,7 @@ Public Class StockHistoryTests
     ''' Opens Stock History from the menu and waits for its item list.
     ''' </summary>
     Private Function Open() As frmStockHistory
-        Dim Before() As Form = Main.MdiChildren
-        Main.StockHistoryMenuItem.PerformClick()
-        Dim fm As frmStockHistory = Main.MdiChildren.OfType(Of frmStockHistory)().First(Function(f) Not Before.Contains(f))
+        Dim fm As frmStockHistory = OpenFromMenu(Of frmStockHistory)(Main.StockHistoryMenuItem)
         Dim Limit As Date = Now.AddSeconds(10)
         Do While (fm.bw.IsBusy OrElse fm.cboItemCode.Items.Count = 0) AndAlso Now < Limit
             Application.DoEvents()

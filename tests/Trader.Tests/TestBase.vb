@@ -78,6 +78,15 @@ Public MustInherit Class TestBase
     End Sub
 
     ''' <summary>
+    ''' Opens a window from frmMain's menu and returns it.
+    ''' </summary>
+    Protected Function OpenFromMenu(Of T As Form)(ByVal Item As ToolStripMenuItem) As T
+        Dim Before() As Form = Main.MdiChildren
+        Item.PerformClick()
+        Return Main.MdiChildren.Except(Before).OfType(Of T)().Single()
+    End Function
+
+    ''' <summary>
     ''' Chooses the item with that text in a grid's ComboBox cell, as a pick from its list does.
     ''' </summary>
     Protected Sub Pick(ByVal g As FlexCell.Grid, ByVal Row As Integer, ByVal Col As Integer, ByVal Text As String)

@@ -27,8 +27,7 @@ Public Class VoucherTests
     ''' Stock History in voucher mode on SOAP, shown for the voucher choice.
     ''' </summary>
     Private Function ShowStockHistory(ByVal Voucher As String) As frmStockHistory
-        Main.StockHistoryMenuItem.PerformClick()
-        Dim sh As frmStockHistory = Main.MdiChildren.OfType(Of frmStockHistory)().Last()
+        Dim sh As frmStockHistory = OpenFromMenu(Of frmStockHistory)(Main.StockHistoryMenuItem)
         ' A worker fills the item list.
         Do While sh.bw.IsBusy
             Application.DoEvents()
