@@ -1,29 +1,19 @@
+''' <summary>
+''' Active batches whose code or item name holds the text; the one chosen goes back with
+''' objWindow.BatchSearchLoad(BatchCode).
+''' </summary>
 Public Class frmBatchSearch
-    Dim obj As New clsdbConnect("")
-    Dim objWindow As Object = Nothing
+    Inherits frmSearch
 
-    ''' <summary>
-    ''' Lists the active batches whose code or item name holds the text; the one chosen goes
-    ''' back with objWindow.BatchSearchLoad(BatchCode). Call before Show.
-    ''' </summary>
-    Public Sub Search(ByVal Text As String, ByVal objWindow As Object, ByVal Caller As String)
-        Me.objWindow = objWindow
-        txtSearch.Text = Text
-        txtSearch.SelectionStart = txtSearch.Text.Length
+    Public Sub New()
+        Text = "Batch Search"
     End Sub
 
-    Private Sub txtSearch_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtSearch.TextChanged
-        dgvList.DataSource = obj.GetDataTable("SELECT [BatchCode],[ItemName],[MRP],[SRate] FROM [tblBatch] WHERE [Active]='True' AND ([BatchCode] LIKE @p0 OR [ItemName] LIKE @p0) ORDER BY [BatchCode]", False, "%" & txtSearch.Text.Trim & "%")
-    End Sub
+    Protected Overrides Function ListSQL() As String
+        Return "SELECT [BatchCode],[ItemName],[MRP],[SRate] FROM [tblBatch] WHERE [Active]='True' AND ([BatchCode] LIKE @p0 OR [ItemName] LIKE @p0) ORDER BY [BatchCode]"
+    End Function
 
-    Private Sub Choose() Handles dgvList.CellDoubleClick
-        If dgvList.CurrentRow Is Nothing Then Exit Sub
-        objWindow.BatchSearchLoad(dgvList.CurrentRow.Cells("BatchCode").Value.ToString())
-        Me.Close()
-    End Sub
-
-    Private Sub frmBatchSearch_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
-        If e.KeyCode = Keys.Enter Then e.SuppressKeyPress = True : Choose()
-        If e.KeyCode = Keys.Escape Then Me.Close()
+    Protected Overrides Sub HandBack(ByVal Row As DataGridViewRow)
+        objWindow.BatchSearchLoad(Row.Cells("BatchCode").Value.ToString())
     End Sub
 End Class

@@ -1,5 +1,5 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
-Partial Class frmBatchSearch
+Partial Class frmSearch
     Inherits System.Windows.Forms.Form
 
     'Form overrides dispose to clean up the component list.
@@ -49,7 +49,7 @@ Partial Class frmBatchSearch
         Me.dgvList.Size = New System.Drawing.Size(476, 300)
         Me.dgvList.TabIndex = 1
         '
-        'frmBatchSearch
+        'frmSearch
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
@@ -60,9 +60,8 @@ Partial Class frmBatchSearch
         Me.KeyPreview = True
         Me.MaximizeBox = False
         Me.MinimizeBox = False
-        Me.Name = "frmBatchSearch"
+        Me.Name = "frmSearch"
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
-        Me.Text = "Batch Search"
         CType(Me.dgvList, System.ComponentModel.ISupportInitialize).EndInit()
         Me.ResumeLayout(False)
         Me.PerformLayout()
