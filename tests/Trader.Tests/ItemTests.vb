@@ -1,5 +1,3 @@
-Imports System.Reflection
-
 Public Class ItemTests
     Inherits TestBase
 
@@ -10,13 +8,6 @@ Public Class ItemTests
         fm.btnSave.PerformClick()
         Return fm
     End Function
-
-    ''' <summary>
-    ''' Raises KeyPress on the control, as typing the character does.
-    ''' </summary>
-    Private Sub Type(ByVal c As Control, ByVal ch As Char)
-        GetType(Control).GetMethod("OnKeyPress", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, New Object() {New KeyPressEventArgs(ch)})
-    End Sub
 
     <Test>
     Public Sub MenuItemSavesRefusesADuplicateCodeAndEdits()

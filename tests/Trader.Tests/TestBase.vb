@@ -71,10 +71,25 @@ Public MustInherit Class TestBase
     End Sub
 
     ''' <summary>
+    ''' Raises an event through its protected On... method (OnKeyDown, OnKeyPress and so on), as
+    ''' the user's key or mouse does.
+    ''' </summary>
+    Protected Sub Raise(ByVal Target As Object, ByVal OnMethod As String, ByVal e As EventArgs)
+        Target.GetType().GetMethod(OnMethod, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Target, New Object() {e})
+    End Sub
+
+    ''' <summary>
     ''' Raises KeyDown on the control, as a key press does.
     ''' </summary>
     Protected Sub Press(ByVal c As Control, ByVal Key As Keys)
-        GetType(Control).GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, New Object() {New KeyEventArgs(Key)})
+        Raise(c, "OnKeyDown", New KeyEventArgs(Key))
+    End Sub
+
+    ''' <summary>
+    ''' Raises KeyPress on the control, as typing the character does.
+    ''' </summary>
+    Protected Sub Type(ByVal c As Control, ByVal ch As Char)
+        Raise(c, "OnKeyPress", New KeyPressEventArgs(ch))
     End Sub
 
     ''' <summary>
@@ -93,7 +108,7 @@ Public MustInherit Class TestBase
         g.Cell(Row, Col).SetFocus()
         Dim cb As FlexCell.ComboBox = g.ComboBox(Col)
         cb.SelectedIndex = cb.FindStringExact(Text)
-        GetType(ComboBox).GetMethod("OnSelectionChangeCommitted", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(cb, New Object() {EventArgs.Empty})
+        Raise(cb, "OnSelectionChangeCommitted", EventArgs.Empty)
     End Sub
 
     ''' <summary>
@@ -102,7 +117,7 @@ Public MustInherit Class TestBase
     Protected Sub Type(ByVal g As FlexCell.Grid, ByVal Row As Integer, ByVal Col As Integer, ByVal Text As String)
         g.Cell(Row, Col).SetFocus()
         g.Cell(Row, Col).Text = Text
-        GetType(Control).GetMethod("OnKeyUp", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(g, New Object() {New KeyEventArgs(Keys.D0)})
+        Raise(g, "OnKeyUp", New KeyEventArgs(Keys.D0))
     End Sub
 
     Protected Sub Exec(ByVal sql As String, ByVal ParamArray Values() As Object)

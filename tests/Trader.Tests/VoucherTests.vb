@@ -1,5 +1,3 @@
-Imports System.Reflection
-
 Public Class VoucherTests
     Inherits TestBase
 
@@ -49,7 +47,7 @@ Public Class VoucherTests
     Private Function DoubleClick(ByVal sh As frmStockHistory, ByVal Row As Integer) As Form
         Dim Before As Form() = Main.MdiChildren
         sh.grd.Cell(Row, 2).SetFocus()
-        GetType(Control).GetMethod("OnMouseDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(sh.grd, New Object() {New MouseEventArgs(MouseButtons.Left, 2, 0, 0, 0)})
+        Raise(sh.grd, "OnMouseDoubleClick", New MouseEventArgs(MouseButtons.Left, 2, 0, 0, 0))
         Return Main.MdiChildren.Except(Before).SingleOrDefault()
     End Function
 
