@@ -60,6 +60,10 @@ Public Class clsdbConnect
     ''' The first value of the first row, or 0.
     ''' </summary>
     Public Function GetID(ByVal sql As String, ByVal ParamArray Values() As Object) As Integer
+        Return FirstValue(sql, Values)
+    End Function
+
+    Private Function FirstValue(ByVal sql As String, ByVal Values() As Object) As Double
         Dim Value As Object = Command(sql, Values).ExecuteScalar()
         If Value Is Nothing OrElse IsDBNull(Value) Then Return 0
         Return Val(Value)
@@ -91,8 +95,6 @@ Public Class clsdbConnect
     ''' The stock figure the query sums, 0 when there are no rows.
     ''' </summary>
     Public Function QOH(ByVal sql As String) As Double
-        Dim Value As Object = Command(sql, New Object() {}).ExecuteScalar()
-        If Value Is Nothing OrElse IsDBNull(Value) Then Return 0
-        Return Val(Value)
+        Return FirstValue(sql, New Object() {})
     End Function
 End Class
