@@ -18,8 +18,13 @@ Public Class frmAccountGroup
             End If
             RefId = obj.GetMaxID("[AccountGroupID]", "[tblAccountGroup]")
             If obj.ExecuteQuery("INSERT INTO [tblAccountGroup] ([AccountGroupID],[AccountGroup]) VALUES(@p0,@p1)", RefId, txtAccountGroup.Text.Trim) = 0 Then Exit Sub
-            ' From a calling window the form closes after saving; else it clears for the next.
+            ' From a calling window (the active Ledger) the new group is added to its list and
+            ' selected, and the form closes; else it clears for the next.
             If tp Then
+                Dim frm As frmLedger = frmMain.ActiveMdiChild
+                frm.cboAccountGroup.Items.Add(New ValueDescriptionPair(RefId, txtAccountGroup.Text.Trim))
+                frm.cboAccountGroup.SelectedIndex = frm.cboAccountGroup.Items.Count - 1
+                txtAccountGroup.Text = ""
                 Me.Close()
             Else
                 txtAccountGroup.Text = ""
@@ -36,7 +41,7 @@ Public Class frmAccountGroup
     End Sub
 
     ''' <summary>
-    ''' Call this before ShowDialog. With tp the form closes after a save.
+    ''' Call this before ShowDialog. With tp a saved group goes into the calling window's list and the form closes.
     ''' </summary>
     Public Sub LoadWindow(ByVal _EditMode As Boolean, Optional ByVal _RefId As Integer = 0, Optional ByVal _tp As Boolean = False)
         EditMode = _EditMode

@@ -7,12 +7,12 @@ Public Class DescListTests
         fm.txtList.Text = "CHEAP"
         fm.btnSave.PerformClick()
         Assert.AreEqual("", fm.txtList.Text)
-        fm.txtList.Text = "COSTLY"
+        fm.txtList.Text = "C:\COSTLY\"
         fm.btnSave.PerformClick()
         Dim dt As DataTable = Query("SELECT [ListID],[List],[Active] FROM [tblList] ORDER BY [ListID]")
         Assert.AreEqual(2, dt.Rows.Count)
         Assert.AreEqual("CHEAP", dt.Rows(0)("List"))
-        Assert.AreEqual("COSTLY", dt.Rows(1)("List"))
+        Assert.AreEqual("C:\COSTLY\", dt.Rows(1)("List"), "a backslash stays as typed")
         Assert.AreEqual(2, dt.Rows(1)("ListID"))
         Assert.AreEqual("True", dt.Rows(1)("Active"))
 

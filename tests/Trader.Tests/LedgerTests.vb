@@ -84,14 +84,26 @@ Public Class LedgerTests
     End Sub
 
     <Test>
-    Public Sub F3OnAccountGroupAddsAGroup()
-        Dim fm As frmLedger = Main.EditLedger("")
+    Public Sub GroupAddedWithF3IsChosenForTheLedger()
+        Dim fm As frmLedger = OpenFromMenu(Of frmLedger)(Main.LedgerMenuItem)
         OnDialog(Of frmAccountGroup)(Sub(g)
-                                         g.txtAccountGroup.Text = "SUNDRY AGENTS"
+                                         g.txtAccountGroup.Text = "BRANCH\DIVISIONS"
                                          g.btnSave.PerformClick()
                                      End Sub)
         Press(fm.cboAccountGroup, Keys.F3)
-        Assert.AreEqual(1, Scalar("SELECT COUNT(*) FROM [tblAccountGroup] WHERE [AccountGroup]='SUNDRY AGENTS'"))
-        Assert.IsFalse(Trader.My.MyProject.Forms.frmAccountGroup.Visible, "with tp the window closes after saving")
+        Assert.AreEqual("BRANCH\DIVISIONS", fm.cboAccountGroup.Text)
+        fm.txtLedger.Text = "RAVI TRADERS"
+        fm.txtAliasName.Text = "RAVI"
+        Press(fm, Keys.F2)
+        Assert.AreEqual("BRANCH\DIVISIONS", Scalar("SELECT [AccountGroup] FROM [tblAccountGroup] WHERE [AccountGroupID]=20"), "a backslash passed as a parameter stays as typed")
+        Assert.AreEqual({20, "BRANCH\DIVISIONS"}, Query("SELECT [AccountGroupID],[AccountGroup] FROM [tblLedger] WHERE [LedgerName]='RAVI TRADERS'").Rows(0).ItemArray)
+        Dim Text As String = Nothing
+        OnDialog(Of frmAccountGroup)(Sub(g)
+                                         Text = g.txtAccountGroup.Text
+                                         g.Close()
+                                     End Sub)
+        Press(fm.cboAccountGroup, Keys.F3)
+        Assert.AreEqual("", Text, "the next F3 opens an empty box")
+        Assert.IsEmpty(Messages)
     End Sub
 End Class

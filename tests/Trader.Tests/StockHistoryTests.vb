@@ -90,6 +90,7 @@ Public Class StockHistoryTests
         Assert.IsFalse(g.Column(1).Visible)
         Assert.AreEqual({"3", "S-3", "Sales"}, {g.Cell(1, 1).Text, g.Cell(1, 3).Text, g.Cell(1, 4).Text})
         Assert.AreEqual({"7", "P-7", "Purchase"}, {g.Cell(2, 1).Text, g.Cell(2, 3).Text, g.Cell(2, 4).Text})
+        Assert.AreEqual("01-Apr-" & FyStartDate.Year, g.Controls.OfType(Of DataGridView)().Single().Rows(0).Cells(2).FormattedValue, "the Date column as the grid shows it")
         Assert.AreEqual(6, g.Rows)
         Assert.AreEqual("10.00", g.Cell(4, 5).Text)
         Assert.AreEqual("4.00", g.Cell(4, 6).Text)

@@ -58,7 +58,8 @@ Public MustInherit Class TestBase
             ElseIf Dialogs.ContainsKey(f.GetType()) AndAlso f.Visible Then
                 Dim Act As Action(Of Form) = Dialogs(f.GetType())
                 Dialogs.Remove(f.GetType())
-                Act(f)
+                ' Run after this tick, so that a message box the action raises is closed too.
+                f.BeginInvoke(Act, f)
             End If
         Next
     End Sub
