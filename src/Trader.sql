@@ -7,12 +7,6 @@ CREATE TABLE [tblSettings] (
   [SystemName] VARCHAR(100) NOT NULL DEFAULT ''
 );
 
-CREATE TABLE [tblUsers] (
-  [UserID] INT NOT NULL PRIMARY KEY,
-  [UserName] VARCHAR(50) NOT NULL,
-  [Password] VARCHAR(100) NULL DEFAULT ''
-);
-
 CREATE TABLE [tblUserRights] (
   [UserID] INT NOT NULL,
   [FormName] VARCHAR(50) NOT NULL,
@@ -28,9 +22,7 @@ CREATE TABLE [tblList] (
 
 CREATE TABLE [tblAccountGroup] (
   [AccountGroupID] INT NOT NULL PRIMARY KEY,
-  [AccountGroup] VARCHAR(100) NOT NULL,
-  [Nature] VARCHAR(20) NULL DEFAULT '',
-  [Active] VARCHAR(5) NULL DEFAULT 'True'
+  [AccountGroup] VARCHAR(100) NOT NULL
 );
 
 CREATE TABLE [tblLedger] (
@@ -78,31 +70,23 @@ CREATE TABLE [tblAccounts] (
 
 CREATE TABLE [tblAccountsVoucherDetails] (
   [VchId] INT NOT NULL DEFAULT 0,
-  [SlNo] INT NOT NULL DEFAULT 0,
-  [VchType] VARCHAR(50) NULL DEFAULT '',
   [DrLId] INT NULL DEFAULT 0,
   [DrLedger] VARCHAR(100) NULL DEFAULT '',
   [CrLId] INT NULL DEFAULT 0,
-  [CrLedger] VARCHAR(100) NULL DEFAULT '',
-  [Amount] DECIMAL(18,2) NOT NULL DEFAULT 0,
-  [Narration] VARCHAR(250) NULL DEFAULT ''
+  [CrLedger] VARCHAR(100) NULL DEFAULT ''
 );
 
 CREATE TABLE [tblJournalDetails] (
   [VchId] INT NOT NULL DEFAULT 0,
-  [SlNo] INT NOT NULL DEFAULT 0,
   [DrLId] INT NULL DEFAULT 0,
   [DrLedger] VARCHAR(100) NULL DEFAULT '',
   [CrLId] INT NULL DEFAULT 0,
-  [CrLedger] VARCHAR(100) NULL DEFAULT '',
-  [Amount] DECIMAL(18,2) NOT NULL DEFAULT 0,
-  [Narration] VARCHAR(250) NULL DEFAULT ''
+  [CrLedger] VARCHAR(100) NULL DEFAULT ''
 );
 
 CREATE TABLE [tblEmployeeMaster] (
   [EmpID] INT NOT NULL PRIMARY KEY,
   [EmpCode] VARCHAR(50) NULL DEFAULT '',
-  [EmpName] VARCHAR(100) NULL DEFAULT '',
   [Designation] VARCHAR(50) NULL DEFAULT ''
 );
 
@@ -110,8 +94,6 @@ CREATE TABLE [tblItemMaster] (
   [ItemID] INT NOT NULL PRIMARY KEY,
   [ItemCode] VARCHAR(50) NOT NULL,
   [ItemName] VARCHAR(100) NOT NULL,
-  [AliasName] VARCHAR(100) NULL DEFAULT '',
-  [Unit] VARCHAR(20) NULL DEFAULT '',
   [BarCodeType] VARCHAR(20) NULL DEFAULT 'Normal',
   [BatchCode] VARCHAR(50) NULL DEFAULT '',
   [MRP] DECIMAL(18,2) NOT NULL DEFAULT 0,
@@ -168,8 +150,7 @@ CREATE TABLE [tblSales] (
   [InvDate] DATETIME NULL,
   [VchType] VARCHAR(50) NULL DEFAULT '',
   [LedgerId] INT NULL DEFAULT 0,
-  [Party] VARCHAR(100) NULL DEFAULT '',
-  [Amount] DECIMAL(18,2) NOT NULL DEFAULT 0
+  [Party] VARCHAR(100) NULL DEFAULT ''
 );
 
 CREATE TABLE [tblPurchase] (
@@ -178,8 +159,7 @@ CREATE TABLE [tblPurchase] (
   [VchDate] DATETIME NULL,
   [VchType] VARCHAR(50) NULL DEFAULT '',
   [LedgerId] INT NULL DEFAULT 0,
-  [Party] VARCHAR(100) NULL DEFAULT '',
-  [Amount] DECIMAL(18,2) NOT NULL DEFAULT 0
+  [Party] VARCHAR(100) NULL DEFAULT ''
 );
 
 CREATE TABLE [tblStockJournal] (
@@ -188,8 +168,7 @@ CREATE TABLE [tblStockJournal] (
   [VchDate] DATETIME NULL,
   [VchType] VARCHAR(50) NULL DEFAULT '',
   [LedgerId] INT NULL DEFAULT 0,
-  [Party] VARCHAR(100) NULL DEFAULT '',
-  [Amount] DECIMAL(18,2) NOT NULL DEFAULT 0
+  [Party] VARCHAR(100) NULL DEFAULT ''
 );
 
 CREATE TABLE [tblProduction] (
@@ -253,21 +232,19 @@ INSERT INTO [tblSettings] ([KeyName],[ValueName],[SystemName]) VALUES
   ('GBlockNegativeStock','False',''), ('GQtyRound','2',''), ('GPriceRound','2',''),
   ('GCurrencyRound','2',''), ('GPrefixBatch','',''), ('GCompanyState','Kerala','');
 
-INSERT INTO [tblUsers] ([UserID],[UserName],[Password]) VALUES (1,'ADMIN','');
-
 INSERT INTO [tblUserRights] ([UserID],[FormName],[Mode]) VALUES
   (1,'List',1), (1,'List',2), (1,'Ledger',1), (1,'Ledger',2), (1,'AccountGroup',1), (1,'AccountGroup',2),
   (1,'Item',1), (1,'Item',2), (1,'Production',1), (1,'Production',2);
 
-INSERT INTO [tblAccountGroup] ([AccountGroupID],[AccountGroup],[Nature]) VALUES
-  (1,'CAPITAL ACCOUNT','Liabilities'), (2,'LOANS (LIABILITY)','Liabilities'),
-  (3,'CURRENT LIABILITIES','Liabilities'), (4,'DUTIES & TAXES','Liabilities'),
-  (5,'SUNDRY CREDITORS','Liabilities'), (6,'FIXED ASSETS','Assets'), (7,'INVESTMENTS','Assets'),
-  (8,'CURRENT ASSETS','Assets'), (9,'SUNDRY DEBTORS','Assets'), (10,'CASH-IN-HAND','Assets'),
-  (11,'STOCK-IN-HAND','Assets'), (12,'SALES ACCOUNTS','Income'), (13,'PURCHASE ACCOUNTS','Expense'),
-  (14,'DIRECT INCOME','Income'), (15,'DIRECT EXPENSE','Expense'), (16,'BANK ACCOUNTS','Assets'),
-  (17,'SALES & PURCHASE RETURN','Income'), (18,'INDIRECT INCOME','Income'),
-  (19,'INDIRECT EXPENSE','Expense');
+INSERT INTO [tblAccountGroup] ([AccountGroupID],[AccountGroup]) VALUES
+  (1,'CAPITAL ACCOUNT'), (2,'LOANS (LIABILITY)'),
+  (3,'CURRENT LIABILITIES'), (4,'DUTIES & TAXES'),
+  (5,'SUNDRY CREDITORS'), (6,'FIXED ASSETS'), (7,'INVESTMENTS'),
+  (8,'CURRENT ASSETS'), (9,'SUNDRY DEBTORS'), (10,'CASH-IN-HAND'),
+  (11,'STOCK-IN-HAND'), (12,'SALES ACCOUNTS'), (13,'PURCHASE ACCOUNTS'),
+  (14,'DIRECT INCOME'), (15,'DIRECT EXPENSE'), (16,'BANK ACCOUNTS'),
+  (17,'SALES & PURCHASE RETURN'), (18,'INDIRECT INCOME'),
+  (19,'INDIRECT EXPENSE');
 
 INSERT INTO [tblLedger] ([LedgerId],[LedgerName],[AliasName],[AccountGroupID],[AccountGroup],[Type],[OpBalance],[CreditLimit],[CreditDays],[Address],[PhoneNo],[MobileNo],[EmailId],[GSTIN],[AreaID],[Area],[Description],[Country],[State],[PriceListID],[PriceList],[CS],[Active]) VALUES
   (1,'CASH','CASH',10,'CASH-IN-HAND','Dr',0,0,0,'','','','','',1,'<NONE>','','India','Kerala',0,'<NONE>','False','True'),

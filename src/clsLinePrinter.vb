@@ -8,7 +8,9 @@ Public Class clsLinePrinter
     Public Sub BillPrint(ByVal PrinterName As String, ByVal FileName As String)
         Dim Args As String = """" & FileName.Replace("\"c, IO.Path.DirectorySeparatorChar) & """"
         If PrinterName <> "" Then Args = "-d """ & PrinterName & """ " & Args
-        Dim p As Process = Process.Start(New ProcessStartInfo("lp", Args) With {.UseShellExecute = False})
+        Dim psi As New ProcessStartInfo("lp", Args)
+        psi.UseShellExecute = False
+        Dim p As Process = Process.Start(psi)
         p.WaitForExit()
     End Sub
 End Class

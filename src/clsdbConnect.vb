@@ -77,11 +77,10 @@ Public Class clsdbConnect
     End Function
 
     ''' <summary>
-    ''' The next voucher number, as text; with a VchType only that type's rows count.
+    ''' The next voucher number, as text.
     ''' </summary>
     Public Function GetVchID(ByVal Column As String, ByVal Table As String, ByVal VchType As String) As String
-        If VchType = "" Then Return GetMaxID(Column, Table).ToString()
-        Return (GetID("SELECT MAX(" & Column & ") FROM " & Table & " WHERE [VchType]=@p0", VchType) + 1).ToString()
+        Return GetMaxID(Column, Table).ToString()
     End Function
 
     ''' <summary>

@@ -25,14 +25,20 @@ Public Class frmItem
 
     Private Sub btnSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSave.Click
         Try
-            If CheckPermission("Item", If(EditMode, modPrevent.EDIT, modPrevent.CREATE)) = False Then Exit Sub
+            Dim ID As Integer = 0
+            If EditMode = True Then
+                If CheckPermission("Item", modPrevent.EDIT) = False Then Exit Sub
+                ID = RefId
+            Else
+                If CheckPermission("Item", modPrevent.CREATE) = False Then Exit Sub
+            End If
             If txtItemCode.Text.Trim = "" Then
                 MsgBox("You Must Enter Item Code", MsgBoxStyle.Information) : txtItemCode.Focus() : Exit Sub
             End If
             If txtItemName.Text.Trim = "" Then
                 MsgBox("You Must Enter Item Name", MsgBoxStyle.Information) : txtItemName.Focus() : Exit Sub
             End If
-            If obj.isExist("SELECT [ItemID] FROM [tblItemMaster] WHERE [ItemCode]=@p0 AND [ItemID]<>@p1", txtItemCode.Text.Trim, If(EditMode, RefId, 0)) Then
+            If obj.isExist("SELECT [ItemID] FROM [tblItemMaster] WHERE [ItemCode]=@p0 AND [ItemID]<>@p1", txtItemCode.Text.Trim, ID) Then
                 MsgBox("Item Code already Exist") : Exit Sub
             End If
 

@@ -32,14 +32,14 @@ Public Class frmSearch
         dgvList.DataSource = obj.GetDataTable(ListSQL(), False, "%" & txtSearch.Text.Trim & "%")
     End Sub
 
-    Private Sub Choose() Handles dgvList.CellDoubleClick
+    Private Sub dgvList_CellDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvList.CellDoubleClick
         If dgvList.CurrentRow Is Nothing Then Exit Sub
         HandBack(dgvList.CurrentRow)
         Me.Close()
     End Sub
 
     Private Sub frmSearch_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
-        If e.KeyCode = Keys.Enter Then e.SuppressKeyPress = True : Choose()
+        If e.KeyCode = Keys.Enter Then e.SuppressKeyPress = True : dgvList_CellDoubleClick(sender, Nothing)
         If e.KeyCode = Keys.Escape Then Me.Close()
     End Sub
 End Class

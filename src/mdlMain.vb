@@ -39,7 +39,6 @@ Module mdlMain
         cn = New MySqlConnection(ConfigurationManager.ConnectionStrings("Trader").ConnectionString)
         cn.Open()
         UserID = Val(ConfigurationManager.AppSettings("UserID"))
-        If UserID = 0 Then UserID = 1
         LoadSettings()
 
         LoginDate = Date.Today
@@ -97,7 +96,11 @@ Module mdlMain
         Next
         Dim c As Control = f
         Do While c IsNot Nothing AndAlso Not c.Focused
-            c = c.Controls.Cast(Of Control)().FirstOrDefault(Function(x) x.ContainsFocus)
+            Dim Inner As Control = Nothing
+            For Each x As Control In c.Controls
+                If x.ContainsFocus Then Inner = x
+            Next
+            c = Inner
         Loop
         If c Is Nothing Then Exit Sub
         e.SuppressKeyPress = True

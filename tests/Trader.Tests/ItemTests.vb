@@ -54,9 +54,8 @@ Public Class ItemTests
 
     <Test>
     Public Sub ItemAndBatchSearchesHandTheChoiceBack()
-        Dim obj As New clsdbConnect("")
-        obj.ExecuteQuery("INSERT INTO [tblItemMaster] ([ItemID],[ItemCode],[ItemName],[Active]) VALUES (1,'A1','SUGAR','True'),(2,'B1','SALT','True'),(3,'C1','SOAP','False')")
-        obj.ExecuteQuery("INSERT INTO [tblBatch] ([BatchId],[BatchCode],[ItemID],[ItemCode],[ItemName],[PRate],[Active]) VALUES (1,'B100',2,'B1','SALT',5,'True')")
+        Exec("INSERT INTO [tblItemMaster] ([ItemID],[ItemCode],[ItemName],[Active]) VALUES (1,'A1','SUGAR','True'),(2,'B1','SALT','True'),(3,'C1','SOAP','False')")
+        Exec("INSERT INTO [tblBatch] ([BatchId],[BatchCode],[ItemID],[ItemCode],[ItemName],[PRate],[Active]) VALUES (1,'B100',2,'B1','SALT',5,'True')")
         AdvancedSearch = True
         BarCode = True
         Dim pr As frmProduction = OpenFromMenu(Of frmProduction)(Main.ProductionMenuItem)

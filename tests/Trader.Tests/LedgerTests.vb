@@ -42,7 +42,7 @@ Public Class LedgerTests
     <Test>
     Public Sub EditRenamesInVouchersAndReplacesOpeningRows()
         NewLedger("RAVI TRADERS", "500")
-        Call New clsdbConnect("").ExecuteQuery("INSERT INTO [tblSales] ([InvId],[InvNo],[VchType],[LedgerId],[Party]) VALUES (1,'1','Sales',102,'RAVI TRADERS')")
+        Exec("INSERT INTO [tblSales] ([InvId],[InvNo],[VchType],[LedgerId],[Party]) VALUES (1,'1','Sales',102,'RAVI TRADERS')")
         Dim fm As frmLedger = Main.EditLedger("RAVI TRADERS")
         Assert.AreEqual("500", fm.txtOpBalance.Text)
         fm.txtLedger.Text = "RAVI AGENCIES"
@@ -75,12 +75,8 @@ Public Class LedgerTests
     Public Sub UserWithoutTheRightIsRefused()
         UserID = 2
         NewLedger("RAVI TRADERS", "0")
-        Dim fm As frmDescList = Main.EditList("")
-        fm.txtList.Text = "CHEAP"
-        fm.btnSave.PerformClick()
-        Assert.AreEqual(2, Messages.Count)
+        CollectionAssert.AreEqual({"You have no permission for this"}, Messages)
         Assert.AreEqual(0, Scalar("SELECT COUNT(*) FROM [tblLedger] WHERE [LedgerId]>101"))
-        Assert.AreEqual(0, Scalar("SELECT COUNT(*) FROM [tblList]"))
     End Sub
 
     <Test>

@@ -120,8 +120,6 @@ Public Class ProductionTests
         Dim Spool As String = Path.Combine(Path.GetTempPath(), "trader-spool-test")
         If Directory.Exists(Spool) Then Directory.Delete(Spool, True)
         Environment.SetEnvironmentVariable("TRADER_SPOOL", Spool)
-        Directory.CreateDirectory(Application.StartupPath & "/Resources")
-        File.Copy(Path.Combine(TestContext.CurrentContext.TestDirectory, "Resources/BarcodeTemplate.ini"), Application.StartupPath & "/Resources/BarcodeTemplate.ini", True)
         AddItems()
         Dim fm As frmProduction = OpenFromMenu(Of frmProduction)(Main.ProductionMenuItem)
         Enter(fm)

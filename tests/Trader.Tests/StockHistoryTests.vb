@@ -99,18 +99,14 @@ Public Class StockHistoryTests
     <Test>
     Public Sub VoucherModeForOneTypeIsDatedByItsHeader()
         AddItems()
-        Dim Types() As String = {"Sales", "PettySales", "POS", "DeliveryNote", "Purchase", "ReceiptNote", "SalesReturn", "PurchaseReturn", "PhysicalStock", "Production"}
+        ' One type for each header table that btnShow_Click joins.
+        Dim Types() As String = {"POS", "Purchase", "SalesReturn", "Production"}
         Dim HeaderDate As Date = FyStartDate.AddDays(2)
+        Exec("INSERT INTO [tblSales] ([InvId],[InvNo],[InvDate],[VchType]) VALUES (1,'N0',@p0,'POS')", HeaderDate)
+        Exec("INSERT INTO [tblPurchase] ([VchId],[VchNo],[VchDate],[VchType]) VALUES (2,'N1',@p0,'Purchase')", HeaderDate)
+        Exec("INSERT INTO [tblStockJournal] ([VchId],[VchNo],[VchDate],[VchType]) VALUES (3,'N2',@p0,'SalesReturn')", HeaderDate)
+        Exec("INSERT INTO [tblProduction] ([VchId],[VchNo],[VchDate]) VALUES (4,'N3',@p0)", HeaderDate)
         For i As Integer = 0 To Types.Length - 1
-            If i < 4 Then
-                Exec("INSERT INTO [tblSales] ([InvId],[InvNo],[InvDate],[VchType]) VALUES (@p0,@p1,@p2,@p3)", i + 1, "N" & i, HeaderDate, Types(i))
-            ElseIf i < 6 Then
-                Exec("INSERT INTO [tblPurchase] ([VchId],[VchNo],[VchDate],[VchType]) VALUES (@p0,@p1,@p2,@p3)", i + 1, "N" & i, HeaderDate, Types(i))
-            ElseIf i < 9 Then
-                Exec("INSERT INTO [tblStockJournal] ([VchId],[VchNo],[VchDate],[VchType]) VALUES (@p0,@p1,@p2,@p3)", i + 1, "N" & i, HeaderDate, Types(i))
-            Else
-                Exec("INSERT INTO [tblProduction] ([VchId],[VchNo],[VchDate]) VALUES (@p0,@p1,@p2)", i + 1, "N" & i, HeaderDate)
-            End If
             ' The history row's own date lies outside the range; the header's date counts.
             Stock(Types(i), FyStartDate.AddYears(-1), i + 1, 1, 1, 0, 5)
         Next
@@ -134,19 +130,23 @@ Public Class StockHistoryTests
         fm.btnShow.PerformClick()
         Dim Xls As String = Path.Combine(Path.GetTempPath(), "StockHistory.xls")
         Dim Pdf As String = Path.Combine(Path.GetTempPath(), "StockHistory.pdf")
-        fm.grd.ExportToExcel(Xls, True, False)
+        File.Delete(Xls)
+        File.Delete(Pdf)
+        OnSaveDialog(Xls)
+        fm.ExcelToolStripButton.PerformClick()
         Using fs As New FileStream(Xls, FileMode.Open)
             Dim Sheet = New HSSFWorkbook(fs).GetSheetAt(0)
             Assert.AreEqual("Item Name", Sheet.GetRow(0).GetCell(0).StringCellValue)
-            Assert.AreEqual("SUGAR", Sheet.GetRow(1).GetCell(0).StringCellValue)
+            Assert.AreEqual({"SUGAR", "A1", "10.00"}, {Sheet.GetRow(1).GetCell(0).StringCellValue, Sheet.GetRow(1).GetCell(1).StringCellValue, Sheet.GetRow(1).GetCell(2).StringCellValue})
         End Using
-        fm.grd.PageSetup.PrintFixedRow = True
-        fm.grd.ExportToPDF(Pdf)
-        Dim p As Process = Process.Start(New ProcessStartInfo("pdftotext", """" & Pdf & """ -") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        OnSaveDialog(Pdf)
+        fm.PDFToolStripButton.PerformClick()
+        Dim p As Process = Process.Start(New ProcessStartInfo("pdftotext", "-layout """ & Pdf & """ -") With {.UseShellExecute = False, .RedirectStandardOutput = True})
         Dim Text As String = p.StandardOutput.ReadToEnd()
         p.WaitForExit()
         StringAssert.Contains("Item Name", Text)
-        StringAssert.Contains("SUGAR", Text)
+        StringAssert.IsMatch("SUGAR +A1 +10\.00", Text)
+        Assert.IsEmpty(Messages)
     End Sub
 
     <Test>

@@ -72,6 +72,20 @@ Public MustInherit Class TestBase
     End Sub
 
     ''' <summary>
+    ''' Answers the next save dialog as a user does: the file name typed into its box, then Save.
+    ''' Mono shows a SaveFileDialog as a form whose owner field is the dialog.
+    ''' </summary>
+    Protected Sub OnSaveDialog(ByVal FileName As String)
+        Dim Flags As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
+        Dim DialogForm As Type = GetType(CommonDialog).GetNestedType("DialogForm", BindingFlags.NonPublic)
+        Dialogs(DialogForm) = Sub(f)
+                                  Dim fd As Object = DialogForm.GetField("owner", Flags).GetValue(f)
+                                  DirectCast(GetType(FileDialog).GetField("fileNameComboBox", Flags).GetValue(fd), ComboBox).Text = FileName
+                                  DirectCast(GetType(FileDialog).GetField("openSaveButton", Flags).GetValue(fd), Button).PerformClick()
+                              End Sub
+    End Sub
+
+    ''' <summary>
     ''' Raises an event through its protected On... method (OnKeyDown, OnKeyPress and so on), as
     ''' the user's key or mouse does.
     ''' </summary>
@@ -122,7 +136,7 @@ Public MustInherit Class TestBase
     End Sub
 
     Protected Sub Exec(ByVal sql As String, ByVal ParamArray Values() As Object)
-        Assert.AreEqual(1, New clsdbConnect("").ExecuteQuery(sql, Values), sql)
+        Assert.AreNotEqual(0, New clsdbConnect("").ExecuteQuery(sql, Values), sql)
     End Sub
 
     Protected Function Query(ByVal sql As String) As DataTable

@@ -15,7 +15,7 @@ Public Class VoucherTests
             "INSERT INTO [tblStockHistory] ([StockHisId],[VchType],[VchDate],[RefId],[ItemID],[QtyIN],[QtyOut],[PRate],[SRate]) VALUES " &
             "(1,'Sales',@p0,1,1,0,2,10,15),(2,'Sales',@p0,1,2,0,1,30,40),(3,'Purchase',@p0,1,1,10,0,12,15),(4,'SalesReturn',@p0,1,1,1,0,11,15)," &
             "(5,'Production',@p0,1,1,5,0,9,0),(6,'POS',@p0,2,1,0,4,10,15),(7,'POS',@p0,2,2,0,1,30,40),(8,'POS',@p0,3,1,0,4,10,15),(9,'POS',@p0,3,2,0,1,30,40)"}
-            Assert.AreNotEqual(0, New clsdbConnect("").ExecuteQuery(sql, FyStartDate))
+            Exec(sql, FyStartDate)
         Next
         dtIM.Rows.Add(1, "SOAP")
         dtIM.Rows.Add(2, "OIL")
@@ -113,7 +113,7 @@ Public Class VoucherTests
     <Test>
     Public Sub CashDeskTakesASplitPaymentOnTheBill()
         PutVouchers()
-        Scalar("INSERT INTO [tblLedger] ([LedgerId],[LedgerName],[AccountGroupID],[AccountGroup]) VALUES (102,'CANARA BANK',16,'BANK ACCOUNTS')")
+        Exec("INSERT INTO [tblLedger] ([LedgerId],[LedgerName],[AccountGroupID],[AccountGroup]) VALUES (102,'CANARA BANK',16,'BANK ACCOUNTS')")
         LMRowsAdd(102, "CANARA BANK", "CANARA BANK", 16, "BANK ACCOUNTS")
         Dim fm As frmPOS = OpenPOS(3)
         Dim Banks As String = "", Balance As String = "", OpenWhenShort, Closed As Boolean
