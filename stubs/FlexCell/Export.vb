@@ -26,21 +26,12 @@ Namespace FlexCell
             Dim cols As List(Of Integer) = ExportColumns(withFixedColumn)
             Dim wb As New HSSFWorkbook()
             Dim sheet As ISheet = wb.CreateSheet("Sheet1")
-            Dim bold As ICellStyle = wb.CreateCellStyle()
-            Dim boldFont As IFont = wb.CreateFont()
-            boldFont.IsBold = True
-            bold.SetFont(boldFont)
             Dim first As Integer = If(withHeaderRow, 0, 1)
             For r As Integer = first To Rows - 1
                 Dim xr As IRow = sheet.CreateRow(r - first)
                 For i As Integer = 0 To cols.Count - 1
-                    Dim xc As ICell = xr.CreateCell(i)
-                    xc.SetCellValue(DisplayText(r, cols(i)))
-                    If r = 0 OrElse Cell(r, cols(i)).FontBold Then xc.CellStyle = bold
+                    xr.CreateCell(i).SetCellValue(DisplayText(r, cols(i)))
                 Next
-            Next
-            For i As Integer = 0 To cols.Count - 1
-                sheet.SetColumnWidth(i, Math.Min(255 * 256, Column(cols(i)).Width * 37))
             Next
             Using fs As New FileStream(file, FileMode.Create, FileAccess.Write)
                 wb.Write(fs)
@@ -96,14 +87,10 @@ Namespace FlexCell
                 If PageSetup.PrintGridLines Then gfx.DrawRectangle(XPens.Gray, rect)
                 Dim text As String = DisplayText(r, c)
                 If text <> "" Then
-                    Dim a As Integer = DgvCell(r, c).Style.Alignment
-                    If a = 0 AndAlso r > 0 Then a = Column(c).Alignment
-                    Dim fmt As XStringFormat = If((a And &H444) <> 0, XStringFormats.CenterRight,
-                        If((a And &H222) <> 0, XStringFormats.Center, XStringFormats.CenterLeft))
                     gfx.Save()
                     gfx.IntersectClip(rect)
                     gfx.DrawString(text, If(r = 0 OrElse Cell(r, c).FontBold, bold, normal), XBrushes.Black,
-                                   New XRect(rect.X + 2, rect.Y, rect.Width - 4, rect.Height), fmt)
+                                   New XRect(rect.X + 2, rect.Y, rect.Width - 4, rect.Height), XStringFormats.CenterLeft)
                     gfx.Restore()
                 End If
                 x += rect.Width

@@ -10,23 +10,12 @@ Namespace FlexCell
 
     ''' <summary>The values are those of DataGridViewContentAlignment.</summary>
     Public Enum AlignmentEnum
-        General = 0
-        TopLeft = 1
-        TopCenter = 2
-        TopRight = 4
-        MiddleLeft = 16
-        MiddleCenter = 32
         MiddleRight = 64
-        BottomLeft = 256
-        BottomCenter = 512
-        BottomRight = 1024
     End Enum
 
     Public Enum EdgeEnum
         xlEdgeLeft = 0
-        xlEdgeTop = 1
         xlEdgeBottom = 2
-        xlEdgeRight = 3
     End Enum
 
     Public Enum CellTypeEnum
@@ -42,30 +31,24 @@ Namespace FlexCell
 
     ''' <summary>The values are those of System.Windows.Forms.BorderStyle.</summary>
     Public Enum BorderStyleEnum
-        None = 0
         FixedSingle = 1
-        Fixed3D = 2
     End Enum
 
     Partial Public Class Grid
         Inherits UserControl
 
         Private Const WM_KEYDOWN As Integer = &H100, WM_KEYUP As Integer = &H101, WM_CHAR As Integer = &H102
-        Private Const WM_SYSKEYDOWN As Integer = &H104, WM_SYSKEYUP As Integer = &H105
 
         Private WithEvents dgv As New InnerGrid
         Private WithEvents datePicker As DateTimePicker
-        Private mDefaultFont As Font
         Private mDisplayRowNumber As Boolean
         Private editOldText As String = ""      ' the cell's text when the DataGridView began editing it
         Private editor As Control               ' the ComboBox or DateTimePicker shown over the current cell
         Private editorRow, editorCol As Integer
         Private loadingEditor As Boolean
         Private deferFocus As Integer           ' > 0 while the DataGridView is inside its own event
-        Private suppressChar As Boolean
         Private lastKey As Message
         Private lastKeyResult As Boolean
-        Private ReadOnly hooked As New List(Of Control)
 
         Public Event CellChange(sender As Object, e As CellChangeEventArgs)
         Public Event ComboClick(sender As Object, e As ComboClickEventArgs)
@@ -268,28 +251,19 @@ Namespace FlexCell
 #End Region
 
 #Region "Appearance"
-        Public Property BackColor2 As Color
-            Get
-                Return dgv.AlternatingRowsDefaultCellStyle.BackColor
-            End Get
+        Public WriteOnly Property BackColor2 As Color
             Set(value As Color)
                 dgv.AlternatingRowsDefaultCellStyle.BackColor = value
             End Set
         End Property
 
-        Public Property BackColorBkg As Color
-            Get
-                Return dgv.BackgroundColor
-            End Get
+        Public WriteOnly Property BackColorBkg As Color
             Set(value As Color)
                 dgv.BackgroundColor = value
             End Set
         End Property
 
-        Public Property GridColor As Color
-            Get
-                Return dgv.GridColor
-            End Get
+        Public WriteOnly Property GridColor As Color
             Set(value As Color)
                 dgv.GridColor = value
             End Set
@@ -299,12 +273,8 @@ Namespace FlexCell
         Public Property UncheckedImage As Bitmap
 
         ''' <summary>The font of the cells and headers; Font stays the control's own font.</summary>
-        Public Shadows Property DefaultFont As Font
-            Get
-                Return If(mDefaultFont, Font)
-            End Get
+        Public Shadows WriteOnly Property DefaultFont As Font
             Set(value As Font)
-                mDefaultFont = value
                 dgv.DefaultCellStyle.Font = value
                 dgv.ColumnHeadersDefaultCellStyle.Font = value
             End Set
@@ -322,37 +292,25 @@ Namespace FlexCell
             End Set
         End Property
 
-        Public Property MultiSelect As Boolean
-            Get
-                Return dgv.MultiSelect
-            End Get
+        Public WriteOnly Property MultiSelect As Boolean
             Set(value As Boolean)
                 dgv.MultiSelect = value
             End Set
         End Property
 
-        Public Property NullText As String
-            Get
-                Return Convert.ToString(dgv.DefaultCellStyle.NullValue)
-            End Get
+        Public WriteOnly Property NullText As String
             Set(value As String)
                 dgv.DefaultCellStyle.NullValue = value
             End Set
         End Property
 
-        Public Shadows Property BorderStyle As BorderStyleEnum
-            Get
-                Return CType(dgv.BorderStyle, BorderStyleEnum)
-            End Get
+        Public Shadows WriteOnly Property BorderStyle As BorderStyleEnum
             Set(value As BorderStyleEnum)
                 dgv.BorderStyle = CType(value, System.Windows.Forms.BorderStyle)
             End Set
         End Property
 
-        Public Property DisplayRowArrow As Boolean
-            Get
-                Return dgv.RowHeadersVisible
-            End Get
+        Public WriteOnly Property DisplayRowArrow As Boolean
             Set(value As Boolean)
                 dgv.RowHeadersVisible = value
             End Set
@@ -395,9 +353,7 @@ Namespace FlexCell
             e.Paint(e.ClipBounds, DataGridViewPaintParts.All)
             Dim r As Rectangle = e.CellBounds
             If b(EdgeEnum.xlEdgeLeft) > 0 Then e.Graphics.DrawLine(Pens.Black, r.Left, r.Top, r.Left, r.Bottom - 1)
-            If b(EdgeEnum.xlEdgeTop) > 0 Then e.Graphics.DrawLine(Pens.Black, r.Left, r.Top, r.Right - 1, r.Top)
             If b(EdgeEnum.xlEdgeBottom) > 0 Then e.Graphics.DrawLine(Pens.Black, r.Left, r.Bottom - 1, r.Right - 1, r.Bottom - 1)
-            If b(EdgeEnum.xlEdgeRight) > 0 Then e.Graphics.DrawLine(Pens.Black, r.Right - 1, r.Top, r.Right - 1, r.Bottom - 1)
             e.Handled = True
         End Sub
 #End Region
@@ -417,11 +373,6 @@ Namespace FlexCell
         End Sub
 
         Private Sub dgv_EditingControlShowing(sender As Object, e As DataGridViewEditingControlShowingEventArgs) Handles dgv.EditingControlShowing
-            If Not hooked.Contains(e.Control) Then
-                hooked.Add(e.Control)
-                AddHandler e.Control.MouseClick, AddressOf Child_MouseClick
-                AddHandler e.Control.MouseDoubleClick, AddressOf Child_MouseDoubleClick
-            End If
             Dim tb As TextBox = TryCast(e.Control, TextBox)
             Dim max As Integer = Column(dgv.CurrentCell.ColumnIndex).MaxLength
             If tb IsNot Nothing Then tb.MaxLength = If(max > 0, max, 32767)
@@ -553,23 +504,18 @@ Namespace FlexCell
         Private Function RaiseKey(m As Message) As Boolean
             Dim code As Integer = CInt(m.WParam.ToInt64() And &HFFFF)
             Select Case m.Msg
-                Case WM_KEYDOWN, WM_SYSKEYDOWN
+                Case WM_KEYDOWN
                     Dim e As New KeyEventArgs(CType(code, Keys) Or ModifierKeys)
                     OnKeyDown(e)
-                    suppressChar = e.SuppressKeyPress
-                    If e.Handled OrElse e.SuppressKeyPress Then Return True
+                    If e.Handled Then Return True
                     ' Enter in a ComboBox cell chooses the item its text names, once the text is final.
                     If e.KeyCode = Keys.Enter AndAlso TypeOf editor Is ComboBox Then BeginInvoke(New Action(Of ComboBox)(AddressOf ComboEnter), editor)
                     Return False
-                Case WM_KEYUP, WM_SYSKEYUP
+                Case WM_KEYUP
                     Dim e As New KeyEventArgs(CType(code, Keys) Or ModifierKeys)
                     OnKeyUp(e)
                     Return e.Handled
                 Case WM_CHAR
-                    If suppressChar Then
-                        suppressChar = False
-                        Return True
-                    End If
                     Dim e As New KeyPressEventArgs(ChrW(code))
                     OnKeyPress(e)
                     Return e.Handled OrElse Not MaskAllows(e.KeyChar)
@@ -577,24 +523,17 @@ Namespace FlexCell
             Return False
         End Function
 
-        Private Sub Child_MouseClick(sender As Object, e As MouseEventArgs) Handles dgv.MouseClick
-            OnMouseClick(ToGrid(sender, e))
+        Private Sub dgv_MouseClick(sender As Object, e As MouseEventArgs) Handles dgv.MouseClick
+            OnMouseClick(e)
         End Sub
 
-        Private Sub Child_MouseDoubleClick(sender As Object, e As MouseEventArgs) Handles dgv.MouseDoubleClick
-            If sender Is dgv Then
-                Dim h As DataGridView.HitTestInfo = dgv.HitTest(e.X, e.Y)
-                If h.RowIndex >= 0 AndAlso h.ColumnIndex >= 0 AndAlso Not dgv(h.ColumnIndex, h.RowIndex) Is dgv.CurrentCell Then
-                    dgv.CurrentCell = dgv(h.ColumnIndex, h.RowIndex)
-                End If
+        Private Sub dgv_MouseDoubleClick(sender As Object, e As MouseEventArgs) Handles dgv.MouseDoubleClick
+            Dim h As DataGridView.HitTestInfo = dgv.HitTest(e.X, e.Y)
+            If h.RowIndex >= 0 AndAlso h.ColumnIndex >= 0 AndAlso Not dgv(h.ColumnIndex, h.RowIndex) Is dgv.CurrentCell Then
+                dgv.CurrentCell = dgv(h.ColumnIndex, h.RowIndex)
             End If
-            OnMouseDoubleClick(ToGrid(sender, e))
+            OnMouseDoubleClick(e)
         End Sub
-
-        Private Function ToGrid(sender As Object, e As MouseEventArgs) As MouseEventArgs
-            Dim p As Point = PointToClient(DirectCast(sender, Control).PointToScreen(e.Location))
-            Return New MouseEventArgs(e.Button, e.Clicks, p.X, p.Y, e.Delta)
-        End Function
 #End Region
 
     End Class
@@ -630,24 +569,17 @@ Namespace FlexCell
             End Set
         End Property
 
-        Public Property Alignment As AlignmentEnum
-            Get
-                Return CType(grid.DgvCell(Row, Col).Style.Alignment, AlignmentEnum)
-            End Get
+        Public WriteOnly Property Alignment As AlignmentEnum
             Set(value As AlignmentEnum)
                 grid.DgvCell(Row, Col).Style.Alignment = CType(value, DataGridViewContentAlignment)
             End Set
         End Property
 
         ''' <summary>The line width drawn on that edge of the cell (0 for none).</summary>
-        Public Property Border(edge As EdgeEnum) As Integer
-            Get
-                Dim b As Integer() = TryCast(grid.DgvCell(Row, Col).Tag, Integer())
-                Return If(b Is Nothing, 0, b(edge))
-            End Get
+        Public WriteOnly Property Border(edge As EdgeEnum) As Integer
             Set(value As Integer)
                 Dim dc As DataGridViewCell = grid.DgvCell(Row, Col)
-                If dc.Tag Is Nothing Then dc.Tag = New Integer(3) {}
+                If dc.Tag Is Nothing Then dc.Tag = New Integer(EdgeEnum.xlEdgeBottom) {}
                 DirectCast(dc.Tag, Integer())(edge) = value
                 grid.InvalidateCell(Row, Col)
             End Set
@@ -698,10 +630,7 @@ Namespace FlexCell
             End Set
         End Property
 
-        Public Property Alignment As AlignmentEnum
-            Get
-                Return CType(dc.DefaultCellStyle.Alignment, AlignmentEnum)
-            End Get
+        Public WriteOnly Property Alignment As AlignmentEnum
             Set(value As AlignmentEnum)
                 dc.DefaultCellStyle.Alignment = CType(value, DataGridViewContentAlignment)
             End Set
@@ -737,10 +666,7 @@ Namespace FlexCell
 
         Friend Owner As Grid
 
-        Public Property AutoComplete As Boolean
-            Get
-                Return AutoCompleteMode <> AutoCompleteMode.None
-            End Get
+        Public WriteOnly Property AutoComplete As Boolean
             Set(value As Boolean)
                 AutoCompleteSource = AutoCompleteSource.ListItems
                 AutoCompleteMode = If(value, AutoCompleteMode.SuggestAppend, AutoCompleteMode.None)
