@@ -15,30 +15,11 @@ Public Class StockHistoryTests
              New clsdbConnect("").GetMaxID("[StockHisId]", "[tblStockHistory]"), VchType, VchDate, RefId, ItemID, QtyIN, QtyOut, PRate, BatchCode)
     End Sub
 
-    ''' <summary>
-    ''' Opens Stock History from the menu and waits for its item list.
-    ''' </summary>
-    Private Function Open() As frmStockHistory
-        Dim fm As frmStockHistory = OpenFromMenu(Of frmStockHistory)(Main.StockHistoryMenuItem)
-        Dim Limit As Date = Now.AddSeconds(10)
-        Do While (fm.bw.IsBusy OrElse fm.cboItemCode.Items.Count = 0) AndAlso Now < Limit
-            Application.DoEvents()
-        Loop
-        Return fm
-    End Function
-
     Private Sub ChooseItem(ByVal fm As frmStockHistory, ByVal ItemID As String)
         For i As Integer = 0 To fm.cboItemCode.Items.Count - 1
             If DirectCast(fm.cboItemCode.Items(i), KeyValuePair(Of String, String)).Key = ItemID Then fm.cboItemCode.SelectedIndex = i
         Next
     End Sub
-
-    Private Function FindRow(ByVal fm As frmStockHistory, ByVal Col As Integer, ByVal Text As String) As Integer
-        For r As Integer = 1 To fm.grd.Rows - 1
-            If fm.grd.Cell(r, Col).Text = Text Then Return r
-        Next
-        Return -1
-    End Function
 
     <Test>
     Public Sub ItemModeGivesARowPerItemAndPerBatchWithTotals()
@@ -46,7 +27,7 @@ Public Class StockHistoryTests
         Stock("Purchase", FyStartDate, 1, 1, 10, 0, 5, "B100")
         Stock("Purchase", FyStartDate, 2, 1, 30, 0, 7, "B200")
         Stock("Purchase", FyStartDate, 3, 2, 5, 0, 2)
-        Dim fm As frmStockHistory = Open()
+        Dim fm As frmStockHistory = OpenStockHistory()
         fm.rdoItem.Checked = True
         fm.btnShow.PerformClick()
         Dim g As FlexCell.Grid = fm.grd
@@ -61,7 +42,7 @@ Public Class StockHistoryTests
         Assert.AreEqual("250.00", g.Cell(4, 10).Text)
 
         BarCode = True
-        fm = Open()
+        fm = OpenStockHistory()
         Assert.IsTrue(fm.chkBatchCode.Visible)
         fm.rdoItem.Checked = True
         fm.chkBatchCode.Checked = True
@@ -79,7 +60,7 @@ Public Class StockHistoryTests
         Stock("Purchase", FyStartDate.AddDays(1), 7, 1, 10, 0, 5)
         Stock("Sales", FyStartDate, 3, 1, 0, 4, 5)
         Stock("Sales", FyStartDate, 3, 2, 0, 9, 5)
-        Dim fm As frmStockHistory = Open()
+        Dim fm As frmStockHistory = OpenStockHistory()
         fm.btnShow.PerformClick()
         Assert.AreEqual({"Please choose an Item"}, Messages)
 
@@ -110,7 +91,7 @@ Public Class StockHistoryTests
             ' The history row's own date lies outside the range; the header's date counts.
             Stock(Types(i), FyStartDate.AddYears(-1), i + 1, 1, 1, 0, 5)
         Next
-        Dim fm As frmStockHistory = Open()
+        Dim fm As frmStockHistory = OpenStockHistory()
         ChooseItem(fm, "1")
         For i As Integer = 0 To Types.Length - 1
             fm.cboVoucher.Text = Types(i)
@@ -125,7 +106,7 @@ Public Class StockHistoryTests
     Public Sub ExportsTheFilledGridToExcelAndPdf()
         AddItems()
         Stock("Purchase", FyStartDate, 1, 1, 10, 0, 5)
-        Dim fm As frmStockHistory = Open()
+        Dim fm As frmStockHistory = OpenStockHistory()
         fm.rdoItem.Checked = True
         fm.btnShow.PerformClick()
         Dim Xls As String = Path.Combine(Path.GetTempPath(), "StockHistory.xls")
@@ -154,7 +135,7 @@ Public Class StockHistoryTests
         AddItems()
         Stock("Purchase", FyStartDate, 1, 1, 10, 0, 5)
         Stock("Purchase", FyStartDate, 2, 2, 2.5, 0, 5)
-        Dim fm As frmStockHistory = Open()
+        Dim fm As frmStockHistory = OpenStockHistory()
         fm.LoadWindow("SELECT [ItemID] AS [Item],[QtyIN] FROM [tblStockHistory] ORDER BY [ItemID]", "Stock", "1")
         Assert.AreEqual({"Item", "QtyIN"}, {fm.grd.Cell(0, 1).Text, fm.grd.Cell(0, 2).Text})
         Assert.AreEqual(200, fm.grd.Column(1).Width)

@@ -117,6 +117,28 @@ Public MustInherit Class TestBase
     End Function
 
     ''' <summary>
+    ''' Opens Stock History from the menu and waits for its item list.
+    ''' </summary>
+    Protected Function OpenStockHistory() As frmStockHistory
+        Dim fm As frmStockHistory = OpenFromMenu(Of frmStockHistory)(Main.StockHistoryMenuItem)
+        Dim Limit As Date = Now.AddSeconds(10)
+        Do While (fm.bw.IsBusy OrElse fm.cboItemCode.Items.Count = 0) AndAlso Now < Limit
+            Application.DoEvents()
+        Loop
+        Return fm
+    End Function
+
+    ''' <summary>
+    ''' The first grid row whose cell in that column holds the text, or -1.
+    ''' </summary>
+    Protected Function FindRow(ByVal fm As frmStockHistory, ByVal Col As Integer, ByVal Text As String) As Integer
+        For r As Integer = 1 To fm.grd.Rows - 1
+            If fm.grd.Cell(r, Col).Text = Text Then Return r
+        Next
+        Return -1
+    End Function
+
+    ''' <summary>
     ''' Chooses the item with that text in a grid's ComboBox cell, as a pick from its list does.
     ''' </summary>
     Protected Sub Pick(ByVal g As FlexCell.Grid, ByVal Row As Integer, ByVal Col As Integer, ByVal Text As String)

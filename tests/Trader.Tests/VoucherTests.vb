@@ -25,20 +25,12 @@ Public Class VoucherTests
     ''' Stock History in voucher mode on SOAP, shown for the voucher choice.
     ''' </summary>
     Private Function ShowStockHistory(ByVal Voucher As String) As frmStockHistory
-        Dim sh As frmStockHistory = OpenFromMenu(Of frmStockHistory)(Main.StockHistoryMenuItem)
-        ' A worker fills the item list.
-        Do While sh.bw.IsBusy
-            Application.DoEvents()
-        Loop
+        Dim sh As frmStockHistory = OpenStockHistory()
         sh.rdoVoucher.Checked = True
         sh.cboItemCode.SelectedIndex = 1
         sh.cboVoucher.SelectedItem = Voucher
         sh.btnShow.PerformClick()
         Return sh
-    End Function
-
-    Private Function FindRow(ByVal sh As frmStockHistory, ByVal VchType As String) As Integer
-        Return Enumerable.Range(1, sh.grd.Rows - 1).First(Function(r) sh.grd.Cell(r, 4).Text = VchType)
     End Function
 
     ''' <summary>
@@ -53,7 +45,7 @@ Public Class VoucherTests
 
     Private Function Open(ByVal Voucher As String, ByVal VchType As String) As Form
         Dim sh As frmStockHistory = ShowStockHistory(Voucher)
-        Return DoubleClick(sh, FindRow(sh, VchType))
+        Return DoubleClick(sh, FindRow(sh, 4, VchType))
     End Function
 
     Private Sub AssertVoucher(ByVal fm As frmVoucher, ByVal VchNo As String, ByVal Party As String, ByVal ParamArray Lines() As String)
@@ -82,7 +74,7 @@ Public Class VoucherTests
         Assert.AreEqual("16.00", sh.grd.Cell(6, 5).Text)
         Assert.IsNull(DoubleClick(sh, 5))
         Assert.IsNull(DoubleClick(sh, 6))
-        Dim fm As frmProduction = CType(DoubleClick(sh, FindRow(sh, "Production")), frmProduction)
+        Dim fm As frmProduction = CType(DoubleClick(sh, FindRow(sh, 4, "Production")), frmProduction)
         Assert.AreEqual("5", fm.txtVchNo.Text)
     End Sub
 
@@ -96,17 +88,15 @@ Public Class VoucherTests
 
     ''' <summary>
     ''' Opens the POS window's Cash Desk, runs the action on it and closes it if it is still open.
-    ''' The action runs after the dialog handler returns, so that a message box it raises is
-    ''' closed too.
     ''' </summary>
     Private Sub CashDesk(ByVal fm As frmPOS, ByVal Act As Action(Of frmCashDesk))
-        OnDialog(Of frmCashDesk)(Sub(cd) cd.BeginInvoke(Sub()
-                                                            Try
-                                                                Act(cd)
-                                                            Finally
-                                                                If cd.Visible Then cd.Close()
-                                                            End Try
-                                                        End Sub))
+        OnDialog(Of frmCashDesk)(Sub(cd)
+                                     Try
+                                         Act(cd)
+                                     Finally
+                                         If cd.Visible Then cd.Close()
+                                     End Try
+                                 End Sub)
         fm.btnCashDesk.PerformClick()
     End Sub
 
