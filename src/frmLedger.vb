@@ -6,6 +6,8 @@ Public Class frmLedger
     Private Sub frmLedger_KeyDown(sender As System.Object, e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
         If e.KeyCode = Keys.F2 Then btnSave_Click(sender, e)
         If e.KeyCode = Keys.Escape Then Me.Close()
+        ' Under Mono an editable combo box hands its key to the form a second time unless it is handled.
+        If e.KeyCode = Keys.F2 Or e.KeyCode = Keys.Escape Then e.Handled = True
     End Sub
 
     Private Sub frmLedger_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load

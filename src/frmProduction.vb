@@ -103,6 +103,8 @@ Public Class frmProduction
         If e.KeyCode = Keys.Escape Then
             Me.Close()
         End If
+        ' Under Mono an editable combo box hands its key to the form a second time unless it is handled.
+        If e.KeyCode = Keys.F2 Or e.KeyCode = Keys.Escape Then e.Handled = True
     End Sub
 
 #End Region

@@ -60,6 +60,8 @@ Public Class frmStockHistory
     Private Sub frmReports_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
         If e.KeyCode = Keys.Escape Then Me.Close()
         If e.KeyCode = Keys.F5 Then btnShow_Click(sender, e)
+        ' Under Mono an editable combo box hands its key to the form a second time unless it is handled.
+        If e.KeyCode = Keys.Escape Or e.KeyCode = Keys.F5 Then e.Handled = True
     End Sub
     ''' <summary>
     ''' Runs Query, fills the grid and adds a totals row for Decimal and Double columns. On error it
@@ -291,17 +293,17 @@ Public Class frmStockHistory
                 Dim VchType = ""
                 If cboVoucher.Text = "<All>" Then
                     ' <All> gives one row per RefId, VchType and VchDate, ordered by date then id.
-                    ' Only the types in the OR list are included, and POS is not among them. Each
+                    ' Only the types in the OR list are included. Each
                     ' row's SOH is that voucher's net movement, so the SOH total is the net for
                     ' the range.
-                    Query = "SELECT [tblStockHistory].[RefId] AS [VchId],[tblStockHistory].[VchDate] AS [Date],[tblStockHistory].[VchType],SUM([tblStockHistory].[QtyIN]+[tblStockHistory].[FreeQtyIN]) AS [QtyIN],SUM([tblStockHistory].[QtyOut]+[tblStockHistory].[FreeQtyOut]) AS [QtyOut],SUM([tblStockHistory].[QtyIN]-[tblStockHistory].[QtyOut]+[tblStockHistory].[FreeQtyIN]-[tblStockHistory].[FreeQtyOut]) AS [SOH],AVG([tblStockHistory].[PRate]) AS [P.Rate],AVG([tblStockHistory].[CRate]) AS [C.Rate],AVG([tblStockHistory].[SRate]) AS [S.Rate],AVG([tblStockHistory].[MRP]) AS [MRP] ,(SUM([tblStockHistory].[QtyIN] + [tblStockHistory].[FreeQtyIN]) * AVG([tblStockHistory].[" & Rate & "])) AS [Stock Value IN],(SUM([tblStockHistory].[QtyOut]+[tblStockHistory].[FreeQtyOut]) * AVG([tblStockHistory].[" & Rate & "])) AS [Stock Value Out],(SUM([tblStockHistory].[QtyIN]-[tblStockHistory].[QtyOut]+[tblStockHistory].[FreeQtyIN]-[tblStockHistory].[FreeQtyOut]) * AVG([tblStockHistory].[" & Rate & "])) AS [SOH Value] FROM [tblStockHistory] WHERE [tblStockHistory].[VchDate] BETWEEN '" & FromDate & "' AND '" & ToDate & "' " + ItemCode + VchType + " AND ([tblStockHistory].[VchType]='Sales' OR [tblStockHistory].[VchType]='PettySales' OR [tblStockHistory].[VchType]='DeliveryNote' OR [tblStockHistory].[VchType]='Purchase'OR [tblStockHistory].[VchType]='LocalPurchase'OR [tblStockHistory].[VchType]='ReceiptNote'  OR [tblStockHistory].[VchType]='SalesReturn' OR [tblStockHistory].[VchType]='PurchaseReturn' OR [tblStockHistory].[VchType]='Production' OR [tblStockHistory].[VchType]='PhysicalStock' OR [tblStockHistory].[VchType]='Opening' OR [tblStockHistory].[VchType]='OpeningStock') GROUP BY [tblStockHistory].[RefId],[tblStockHistory].[VchType],[tblStockHistory].[VchDate] ORDER BY [tblStockHistory].[VchDate],[tblStockHistory].[RefId]"
+                    Query = "SELECT [tblStockHistory].[RefId] AS [VchId],[tblStockHistory].[VchDate] AS [Date],[tblStockHistory].[VchType],SUM([tblStockHistory].[QtyIN]+[tblStockHistory].[FreeQtyIN]) AS [QtyIN],SUM([tblStockHistory].[QtyOut]+[tblStockHistory].[FreeQtyOut]) AS [QtyOut],SUM([tblStockHistory].[QtyIN]-[tblStockHistory].[QtyOut]+[tblStockHistory].[FreeQtyIN]-[tblStockHistory].[FreeQtyOut]) AS [SOH],AVG([tblStockHistory].[PRate]) AS [P.Rate],AVG([tblStockHistory].[CRate]) AS [C.Rate],AVG([tblStockHistory].[SRate]) AS [S.Rate],AVG([tblStockHistory].[MRP]) AS [MRP] ,(SUM([tblStockHistory].[QtyIN] + [tblStockHistory].[FreeQtyIN]) * AVG([tblStockHistory].[" & Rate & "])) AS [Stock Value IN],(SUM([tblStockHistory].[QtyOut]+[tblStockHistory].[FreeQtyOut]) * AVG([tblStockHistory].[" & Rate & "])) AS [Stock Value Out],(SUM([tblStockHistory].[QtyIN]-[tblStockHistory].[QtyOut]+[tblStockHistory].[FreeQtyIN]-[tblStockHistory].[FreeQtyOut]) * AVG([tblStockHistory].[" & Rate & "])) AS [SOH Value] FROM [tblStockHistory] WHERE [tblStockHistory].[VchDate] BETWEEN '" & FromDate & "' AND '" & ToDate & "' " + ItemCode + VchType + " AND ([tblStockHistory].[VchType]='Sales' OR [tblStockHistory].[VchType]='PettySales' OR [tblStockHistory].[VchType]='POS' OR [tblStockHistory].[VchType]='DeliveryNote' OR [tblStockHistory].[VchType]='Purchase'OR [tblStockHistory].[VchType]='LocalPurchase'OR [tblStockHistory].[VchType]='ReceiptNote'  OR [tblStockHistory].[VchType]='SalesReturn' OR [tblStockHistory].[VchType]='PurchaseReturn' OR [tblStockHistory].[VchType]='Production' OR [tblStockHistory].[VchType]='PhysicalStock' OR [tblStockHistory].[VchType]='Opening' OR [tblStockHistory].[VchType]='OpeningStock') GROUP BY [tblStockHistory].[RefId],[tblStockHistory].[VchType],[tblStockHistory].[VchDate] ORDER BY [tblStockHistory].[VchDate],[tblStockHistory].[RefId]"
                     Dim dt As DataTable = obj.GetDataTable(Query, False)
                     ' Columns.Add with only a name makes a String column, so VchNo is neither
                     ' formatted nor totalled. For types with no lookup below, such as Opening and
                     ' OpeningStock, it stays DBNull and its cell is blank.
                     dt.Columns.Add("VchNo")
                     For i As Integer = 0 To dt.Rows.Count - 1
-                        If dt.Rows(i)("VchType").ToString = "Sales" Or dt.Rows(i)("VchType").ToString = "PettySales" Or dt.Rows(i)("VchType").ToString = "DeliveryNote" Then
+                        If dt.Rows(i)("VchType").ToString = "Sales" Or dt.Rows(i)("VchType").ToString = "PettySales" Or dt.Rows(i)("VchType").ToString = "POS" Or dt.Rows(i)("VchType").ToString = "DeliveryNote" Then
                             ' One lookup query runs per row, and the voucher type picks the table.
                             ' Returns and physical stock use tblStockJournal, and Production uses
                             ' tblProduction with no type filter. If several header rows match, the

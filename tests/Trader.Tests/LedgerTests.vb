@@ -102,4 +102,17 @@ Public Class LedgerTests
         Assert.AreEqual("", Text, "the next F3 opens an empty box")
         Assert.IsEmpty(Messages)
     End Sub
+
+    <Test>
+    Public Sub F2PressedInTheGroupBoxSavesOnce()
+        Dim fm As frmLedger = OpenFromMenu(Of frmLedger)(Main.LedgerMenuItem)
+        fm.txtLedger.Text = "RAVI TRADERS"
+        fm.txtAliasName.Text = "RAVI"
+        fm.cboAccountGroup.Focus()
+        ' A key press reaches the combo box as a WM_KEYDOWN message; Press would skip that path.
+        Dim m As Message = Message.Create(fm.cboAccountGroup.Handle, &H100, New IntPtr(Keys.F2), IntPtr.Zero)
+        GetType(Control).GetMethod("WndProc", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(fm.cboAccountGroup, New Object() {m})
+        Assert.AreEqual(1, Scalar("SELECT COUNT(*) FROM [tblLedger] WHERE [LedgerName]='RAVI TRADERS'"))
+        Assert.IsEmpty(Messages)
+    End Sub
 End Class

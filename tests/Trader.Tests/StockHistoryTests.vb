@@ -56,9 +56,10 @@ Public Class StockHistoryTests
     Public Sub VoucherModeForAllTypesListsVouchersInDateOrder()
         AddItems()
         Exec("INSERT INTO [tblPurchase] ([VchId],[VchNo],[VchDate],[VchType]) VALUES (7,'P-7',@p0,'Purchase')", FyStartDate.AddDays(1))
-        Exec("INSERT INTO [tblSales] ([InvId],[InvNo],[InvDate],[VchType]) VALUES (3,'S-3',@p0,'Sales')", FyStartDate)
+        Exec("INSERT INTO [tblSales] ([InvId],[InvNo],[InvDate],[VchType]) VALUES (3,'S-3',@p0,'Sales'),(5,'POS-5',@p1,'POS')", FyStartDate, FyStartDate.AddDays(2))
         Stock("Purchase", FyStartDate.AddDays(1), 7, 1, 10, 0, 5)
         Stock("Sales", FyStartDate, 3, 1, 0, 4, 5)
+        Stock("POS", FyStartDate.AddDays(2), 5, 1, 0, 1, 5)
         Stock("Sales", FyStartDate, 3, 2, 0, 9, 5)
         Dim fm As frmStockHistory = OpenStockHistory()
         fm.btnShow.PerformClick()
@@ -71,10 +72,11 @@ Public Class StockHistoryTests
         Assert.IsFalse(g.Column(1).Visible)
         Assert.AreEqual({"3", "S-3", "Sales"}, {g.Cell(1, 1).Text, g.Cell(1, 3).Text, g.Cell(1, 4).Text})
         Assert.AreEqual({"7", "P-7", "Purchase"}, {g.Cell(2, 1).Text, g.Cell(2, 3).Text, g.Cell(2, 4).Text})
+        Assert.AreEqual({"5", "POS-5", "POS"}, {g.Cell(3, 1).Text, g.Cell(3, 3).Text, g.Cell(3, 4).Text})
         Assert.AreEqual("01-Apr-" & FyStartDate.Year, g.Controls.OfType(Of DataGridView)().Single().Rows(0).Cells(2).FormattedValue, "the Date column as the grid shows it")
-        Assert.AreEqual(6, g.Rows)
-        Assert.AreEqual("10.00", g.Cell(4, 5).Text)
-        Assert.AreEqual("4.00", g.Cell(4, 6).Text)
+        Assert.AreEqual(7, g.Rows)
+        Assert.AreEqual("10.00", g.Cell(5, 5).Text)
+        Assert.AreEqual("5.00", g.Cell(5, 6).Text, "the POS voucher's 1 counts in QtyOut")
     End Sub
 
     <Test>

@@ -70,10 +70,11 @@ Public Class VoucherTests
     Public Sub RowWithoutIdOpensNothingAndProductionOpensProduction()
         PutVouchers()
         Dim sh As frmStockHistory = ShowStockHistory("<All>")
-        ' Four vouchers fill rows 1 to 4, row 5 is blank and row 6 holds the totals.
-        Assert.AreEqual("16.00", sh.grd.Cell(6, 5).Text)
-        Assert.IsNull(DoubleClick(sh, 5))
-        Assert.IsNull(DoubleClick(sh, 6))
+        ' Six vouchers, the two POS bills among them, fill rows 1 to 6, row 7 is blank and row 8
+        ' holds the totals.
+        Assert.AreEqual("16.00", sh.grd.Cell(8, 5).Text)
+        Assert.IsNull(DoubleClick(sh, 7))
+        Assert.IsNull(DoubleClick(sh, 8))
         Dim fm As frmProduction = CType(DoubleClick(sh, FindRow(sh, 4, "Production")), frmProduction)
         Assert.AreEqual("5", fm.txtVchNo.Text)
     End Sub
