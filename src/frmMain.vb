@@ -45,47 +45,35 @@ Public Class frmMain
         Me.Close()
     End Sub
 
-    ''' <summary>
-    ''' Opens the Ledger window, new with an empty name, else on the ledger of that name.
-    ''' </summary>
     Public Function EditLedger(ByVal Name As String) As frmLedger
-        Dim ID As Integer = FindID("SELECT [LedgerId] FROM [tblLedger] WHERE [LedgerName]=@p0", Name)
-        If ID < 0 Then Return Nothing
-        Dim fm As New frmLedger
-        fm.LoadWindow(ID > 0, ID)
-        ShowChild(fm)
-        Return fm
+        Return Edit(Of frmLedger)("SELECT [LedgerId] FROM [tblLedger] WHERE [LedgerName]=@p0", Name)
     End Function
 
     Public Function EditList(ByVal Name As String) As frmDescList
-        Dim ID As Integer = FindID("SELECT [ListID] FROM [tblList] WHERE [List]=@p0", Name)
-        If ID < 0 Then Return Nothing
-        Dim fm As New frmDescList
-        fm.LoadWindow(ID > 0, ID)
-        ShowChild(fm)
-        Return fm
+        Return Edit(Of frmDescList)("SELECT [ListID] FROM [tblList] WHERE [List]=@p0", Name)
     End Function
 
     Public Function EditItem(ByVal Name As String) As frmItem
-        Dim ID As Integer = FindID("SELECT [ItemID] FROM [tblItemMaster] WHERE [ItemName]=@p0", Name)
-        If ID < 0 Then Return Nothing
-        Dim fm As New frmItem
-        fm.LoadWindow(ID > 0, ID)
-        ShowChild(fm)
-        Return fm
+        Return Edit(Of frmItem)("SELECT [ItemID] FROM [tblItemMaster] WHERE [ItemName]=@p0", Name)
     End Function
 
     ''' <summary>
-    ''' 0 for an empty name (a new entry), the row's id when found, else a message and -1.
+    ''' Opens the window new for an empty name, else on the row whose id sql finds for the name;
+    ''' a name not found gives a message and no window.
     ''' </summary>
-    Private Function FindID(ByVal sql As String, ByVal Name As String) As Integer
-        If Name = "" Then Return 0
-        Dim ID As Integer = obj.GetID(sql, Name)
-        If ID = 0 Then
-            MsgBox(Name & " not found", MsgBoxStyle.Information)
-            Return -1
+    Private Function Edit(Of T As {Form, New})(ByVal sql As String, ByVal Name As String) As T
+        Dim ID As Integer = 0
+        If Name <> "" Then
+            ID = obj.GetID(sql, Name)
+            If ID = 0 Then
+                MsgBox(Name & " not found", MsgBoxStyle.Information)
+                Return Nothing
+            End If
         End If
-        Return ID
+        Dim fm As New T
+        CObj(fm).LoadWindow(ID > 0, ID)
+        ShowChild(fm)
+        Return fm
     End Function
 
     Private Sub ShowChild(ByVal fm As Form)

@@ -110,8 +110,7 @@ Public Class LedgerTests
         fm.txtAliasName.Text = "RAVI"
         fm.cboAccountGroup.Focus()
         ' A key press reaches the combo box as a WM_KEYDOWN message; Press would skip that path.
-        Dim m As Message = Message.Create(fm.cboAccountGroup.Handle, &H100, New IntPtr(Keys.F2), IntPtr.Zero)
-        GetType(Control).GetMethod("WndProc", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(fm.cboAccountGroup, New Object() {m})
+        Raise(fm.cboAccountGroup, "WndProc", Message.Create(fm.cboAccountGroup.Handle, &H100, New IntPtr(Keys.F2), IntPtr.Zero))
         Assert.AreEqual(1, Scalar("SELECT COUNT(*) FROM [tblLedger] WHERE [LedgerName]='RAVI TRADERS'"))
         Assert.IsEmpty(Messages)
     End Sub

@@ -86,10 +86,10 @@ Public MustInherit Class TestBase
     End Sub
 
     ''' <summary>
-    ''' Raises an event through its protected On... method (OnKeyDown, OnKeyPress and so on), as
-    ''' the user's key or mouse does.
+    ''' Raises an event through its protected On... method (OnKeyDown, OnKeyPress and so on), or
+    ''' hands a message to WndProc, as the user's key or mouse does.
     ''' </summary>
-    Protected Sub Raise(ByVal Target As Object, ByVal OnMethod As String, ByVal e As EventArgs)
+    Protected Sub Raise(ByVal Target As Object, ByVal OnMethod As String, ByVal e As Object)
         Target.GetType().GetMethod(OnMethod, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Target, New Object() {e})
     End Sub
 
