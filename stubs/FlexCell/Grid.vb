@@ -523,6 +523,12 @@ Namespace FlexCell
             Return False
         End Function
 
+        Private Sub dgv_MouseDown(sender As Object, e As MouseEventArgs) Handles dgv.MouseDown
+            ' Under Mono a grid clicked while another grid's editing control has the focus doesn't take it, and keys
+            ' then reach no window. Taken before the current cell moves, so that a ComboBox cell's box gets it in turn.
+            If Not dgv.ContainsFocus Then dgv.Focus()
+        End Sub
+
         Private Sub dgv_MouseClick(sender As Object, e As MouseEventArgs) Handles dgv.MouseClick
             OnMouseClick(e)
         End Sub

@@ -1,3 +1,4 @@
+Imports System.Reflection
 Imports System.IO
 
 Public Class ProductionTests
@@ -113,6 +114,33 @@ Public Class ProductionTests
         fm.grdRM.Cell(2, 7).SetFocus()
         Press(fm.grdRM, Keys.F8)
         Assert.AreEqual({3, "2"}, {fm.grdRM.Rows, fm.lblQtyOut.Text})
+    End Sub
+
+    ''' <summary>
+    ''' Edits row 1 of one grid as a keystroke does, then presses and releases the mouse on row 1 of the other.
+    ''' </summary>
+    Private Sub ClickAfterEdit(ByVal Edited As FlexCell.Grid, ByVal EditCol As Integer, ByVal Clicked As FlexCell.Grid, ByVal Col As Integer)
+        Dim Inner As FieldInfo = GetType(FlexCell.Grid).GetField("_dgv", BindingFlags.NonPublic Or BindingFlags.Instance)
+        Dim dgv As DataGridView = Inner.GetValue(Edited)
+        Edited.Cell(1, EditCol).SetFocus()
+        dgv.BeginEdit(True)
+        dgv.EditingControl.Focus()
+        dgv = Inner.GetValue(Clicked)
+        Dim r As Drawing.Rectangle = dgv.GetCellDisplayRectangle(Col, 0, False)
+        For Each Msg As Integer In {&H201, &H202}
+            Raise(dgv, "WndProc", Message.Create(dgv.Handle, Msg, New IntPtr(1), New IntPtr((r.Y + 5) << 16 Or (r.X + 5))))
+        Next
+    End Sub
+
+    <Test>
+    Public Sub AClickInTheOtherGridAfterAnEditTakesTheKeyboard()
+        AddItems()
+        Dim fm As frmProduction = OpenFromMenu(Of frmProduction)(Main.ProductionMenuItem)
+        Pick(fm.grdRM, 1, 5, "RM1")
+        ClickAfterEdit(fm.grdFG, 8, fm.grdRM, 6)
+        Assert.IsTrue(fm.grdRM.ContainsFocus, "a locked cell")
+        ClickAfterEdit(fm.grdRM, 7, fm.grdFG, 4)
+        Assert.IsTrue(fm.grdFG.ComboBox(4).Focused, "a ComboBox cell")
     End Sub
 
     <Test>
