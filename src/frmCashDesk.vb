@@ -30,7 +30,7 @@ Public Class frmCashDesk
         ' Needs at least one ledger in group 16, since index 0 on an empty list throws.
         cboBank.SelectedIndex = 0
 
-        cboBank.Enabled = False
+        cboBank.Enabled = True
 
         ' This runs after SelectedIndex = 0, so a bank name stored at the last close can replace
         ' the first ledger.

@@ -158,8 +158,8 @@ Public Class frmLedger
     End Sub
 
     Private Sub txtAliasName_GotFocus(sender As Object, e As System.EventArgs) Handles txtAliasName.GotFocus
-        ' The alias is not overwritten for ledgers with an id below 102.
-        If RefId < 102 Then Return
+        ' A new ledger's alias is filled from its name; an edit keeps the stored alias.
+        If EditMode Then Return
         txtAliasName.Text = txtLedger.Text
     End Sub
 

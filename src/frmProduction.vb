@@ -202,7 +202,7 @@ Public Class frmProduction
         Next
 
 
-        sqry = "SELECT [VchId],[SlNo],[BatchId],[BatchType],[BatchCode],[ItemID],[ItemCode],[ItemName],[Qty],[PRate],[SRate],[MRP],[Amount],[ExpDate],[blnExp] FROM [tblSalesItem] WHERE [VchId]=" & ID & " ORDER BY [SlNo]"
+        sqry = "SELECT [VchId],[SlNo],[BatchId],[BatchType],[BatchCode],[ItemID],[ItemCode],[ItemName],[Qty],[PRate],[CRate],[SRate],[MRP],[Amount],[ExpDate],[blnExp] FROM [tblSalesItem] WHERE [VchId]=" & ID & " ORDER BY [SlNo]"
         ds = obj.ExcuteSelectQuery(sqry)
         For Each dRow As DataRow In ds.Tables(0).Rows
             With grdFG
@@ -214,6 +214,7 @@ Public Class frmProduction
                 .Cell(.Rows - 1, fINa).Text = dRow.Item("ItemName").ToString()
                 .Cell(.Rows - 1, fQty).Text = dRow.Item("Qty").ToString()
                 .Cell(.Rows - 1, fPRat).Text = dRow.Item("PRate").ToString()
+                .Cell(.Rows - 1, fCRat).Text = dRow.Item("CRate").ToString()
                 .Cell(.Rows - 1, fSRat).Text = dRow.Item("SRate").ToString()
                 .Cell(.Rows - 1, fMRP).Text = dRow.Item("MRP").ToString()
                 .Cell(.Rows - 1, fAmt).Text = dRow.Item("Amount").ToString()
@@ -223,7 +224,7 @@ Public Class frmProduction
             End With
         Next
 
-        sqry = "SELECT [SlNo],[BatchId],[BatchType],[BatchCode],[ItemID],[ItemCode],[ItemName],[Qty],[PRate],[SRate],[MRP],[Amount],[ExpDate],[blnExp] FROM [tblPurchaseItem] WHERE [VchId]=" & ID & " ORDER BY [SlNo]"
+        sqry = "SELECT [SlNo],[BatchId],[BatchType],[BatchCode],[ItemID],[ItemCode],[ItemName],[Qty],[PRate],[CRate],[SRate],[MRP],[Amount],[ExpDate],[blnExp] FROM [tblPurchaseItem] WHERE [VchId]=" & ID & " ORDER BY [SlNo]"
         ds = obj.ExcuteSelectQuery(sqry)
 
         For Each dRow As DataRow In ds.Tables(0).Rows
@@ -239,6 +240,7 @@ Public Class frmProduction
                 .Cell(.Rows - 1, 6).Text = dRow.Item("ItemName").ToString()
                 .Cell(.Rows - 1, Qty).Text = dRow.Item("Qty").ToString()
                 .Cell(.Rows - 1, PRat).Text = dRow.Item("PRate").ToString()
+                .Cell(.Rows - 1, CRat).Text = dRow.Item("CRate").ToString()
                 .Cell(.Rows - 1, SRat).Text = dRow.Item("SRate").ToString()
                 .Cell(.Rows - 1, MRP).Text = dRow.Item("MRP").ToString()
                 .Cell(.Rows - 1, Amt).Text = dRow.Item("Amount").ToString()
@@ -792,10 +794,14 @@ Public Class frmProduction
             End If
         Next
 
-        ' Errors are reported one at a time in this order: batch code, zero quantity, then missing
-        ' item id.
+        ' Errors are reported one at a time in this order: batch code, expiry date, zero quantity,
+        ' then missing item id.
         If BatchFlg Then
             MsgBox("You should enter Batch Code") : Exit Sub
+        End If
+        ' The Expiry column is shown only when GExpiry is on.
+        If ExpFlg And GExpiry Then
+            MsgBox("You should enter Expiry Date") : Exit Sub
         End If
 
         If ZQty Then
@@ -975,6 +981,8 @@ Public Class frmProduction
             Me.Cursor = Cursors.Default
 
         Catch ex As Exception
+            If Trans IsNot Nothing AndAlso Trans.Connection IsNot Nothing Then Trans.Rollback()
+            Me.Cursor = Cursors.Default
             MsgBox(ex.Message, MsgBoxStyle.Information)
 
 
@@ -1314,10 +1322,9 @@ Public Class frmProduction
     Private Sub ResetMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ResetMenuItem.Click
         Try
             SaveSetting("BRARIMEX", "Production", "ICo", 200)
-            ' In this grid column 5 is Item Name and column 6 is Batch Code.
-            Me.grdFG.Column(5).Width = 200
+            Me.grdFG.Column(fICo).Width = 200
             SaveSetting("BRARIMEX", "Production", "INa", 150)
-            Me.grdFG.Column(6).Width = 150
+            Me.grdFG.Column(fINa).Width = 150
         Catch ex As Exception
 
         End Try

@@ -81,6 +81,7 @@ Public Class frmStockHistory
                 Dim grfx As Graphics = Me.CreateGraphics()
                 Dim ft As New Font(grd.Font.Name, grd.Font.Size, FontStyle.Bold)
                 Dim mySize As SizeF = grfx.MeasureString(dt.Tables(0).Columns(iCol).Caption, ft)
+                grfx.Dispose() : ft.Dispose()
                 ' Captions are measured in bold with 10 pixels of padding. This step only ever
                 ' widens a column, never narrows it.
                 If grd.Column(iCol + 1).Width < mySize.Width + 10 Then
@@ -224,6 +225,7 @@ Public Class frmStockHistory
                     Dim grfx As Graphics = Me.CreateGraphics()
                     Dim ft As New Font(grd.Font.Name, grd.Font.Size, FontStyle.Bold)
                     Dim mySize As SizeF = grfx.MeasureString(dt.Columns(iCol).Caption, ft)
+                    grfx.Dispose() : ft.Dispose()
                     If grd.Column(iCol + 1).Width < mySize.Width + 10 Then
                         grd.Column(iCol + 1).Width = (mySize.Width + 10)
                     End If
@@ -343,6 +345,7 @@ Public Class frmStockHistory
                         Dim grfx As Graphics = Me.CreateGraphics()
                         Dim ft As New Font(grd.Font.Name, grd.Font.Size, FontStyle.Bold)
                         Dim mySize As SizeF = grfx.MeasureString(dt.Columns(iCol).Caption, ft)
+                        grfx.Dispose() : ft.Dispose()
                         If grd.Column(iCol + 1).Width < mySize.Width + 10 Then
                             grd.Column(iCol + 1).Width = (mySize.Width + 10)
                         End If
@@ -394,7 +397,7 @@ Public Class frmStockHistory
                     ' through tblSales along with the sales types.
                     VchType = " AND [tblStockHistory].[VchType] = '" + cboVoucher.Text + "'"
                     If cboVoucher.Text = "Sales" Or cboVoucher.Text = "PettySales" Or cboVoucher.Text = "POS" Or cboVoucher.Text = "DeliveryNote" Then
-                        Query = "SELECT [tblSales].[InvID] AS [VchID],[tblSales].[InvDate] AS [Date],[tblSales].[InvNo] AS [VchNo],[tblStockHistory].[VchType],SUM([tblStockHistory].[QtyIN]+[tblStockHistory].[FreeQtyIN]) AS [QtyIN],SUM([tblStockHistory].[QtyOut]+[tblStockHistory].[FreeQtyOut]) AS [QtyOut],SUM([tblStockHistory].[QtyIN]-[tblStockHistory].[QtyOut]+[tblStockHistory].[FreeQtyIN]-[tblStockHistory].[FreeQtyOut]) AS [SOH],AVG([tblStockHistory].[PRate]) AS [P.Rate],AVG([tblStockHistory].[CRate]) AS [C.Rate],AVG([tblStockHistory].[SRate]) AS [S.Rate],AVG([tblStockHistory].[MRP]) AS [MRP] ,(SUM([tblStockHistory].[QtyIN]+[tblStockHistory].[FreeQtyIN]) * AVG([tblStockHistory].[" & Rate & "])) AS [Stock Value IN],(SUM([tblStockHistory].[QtyOut]+[tblStockHistory].[FreeQtyOut]) * AVG([tblStockHistory].[" & Rate & "])) AS [Stock Value Out],(SUM([tblStockHistory].[QtyIN]-[tblStockHistory].[QtyOut]) * AVG([tblStockHistory].[" & Rate & "])) AS [SOH Value] FROM [tblSales],[tblStockHistory] WHERE [tblSales].[InvID]=[tblStockHistory].[RefId] AND [tblSales].[InvDate] BETWEEN '" & FromDate & "' AND '" & ToDate & "' " + ItemCode + VchType + " GROUP BY [tblSales].[InvID],[tblSales].[InvNo],[tblSales].[InvDate],[tblStockHistory].[VchType] ORDER BY [tblSales].[InvDate],[tblSales].[InvID]"
+                        Query = "SELECT [tblSales].[InvID] AS [VchID],[tblSales].[InvDate] AS [Date],[tblSales].[InvNo] AS [VchNo],[tblStockHistory].[VchType],SUM([tblStockHistory].[QtyIN]+[tblStockHistory].[FreeQtyIN]) AS [QtyIN],SUM([tblStockHistory].[QtyOut]+[tblStockHistory].[FreeQtyOut]) AS [QtyOut],SUM([tblStockHistory].[QtyIN]-[tblStockHistory].[QtyOut]+[tblStockHistory].[FreeQtyIN]-[tblStockHistory].[FreeQtyOut]) AS [SOH],AVG([tblStockHistory].[PRate]) AS [P.Rate],AVG([tblStockHistory].[CRate]) AS [C.Rate],AVG([tblStockHistory].[SRate]) AS [S.Rate],AVG([tblStockHistory].[MRP]) AS [MRP] ,(SUM([tblStockHistory].[QtyIN]+[tblStockHistory].[FreeQtyIN]) * AVG([tblStockHistory].[" & Rate & "])) AS [Stock Value IN],(SUM([tblStockHistory].[QtyOut]+[tblStockHistory].[FreeQtyOut]) * AVG([tblStockHistory].[" & Rate & "])) AS [Stock Value Out],(SUM([tblStockHistory].[QtyIN]-[tblStockHistory].[QtyOut]+[tblStockHistory].[FreeQtyIN]-[tblStockHistory].[FreeQtyOut]) * AVG([tblStockHistory].[" & Rate & "])) AS [SOH Value] FROM [tblSales],[tblStockHistory] WHERE [tblSales].[InvID]=[tblStockHistory].[RefId] AND [tblSales].[InvDate] BETWEEN '" & FromDate & "' AND '" & ToDate & "' " + ItemCode + VchType + " GROUP BY [tblSales].[InvID],[tblSales].[InvNo],[tblSales].[InvDate],[tblStockHistory].[VchType] ORDER BY [tblSales].[InvDate],[tblSales].[InvID]"
                         ' SetWindow sets the VchType field to an empty string.
                         SetWindow("Sales", "")
                     ElseIf cboVoucher.Text = "Purchase" Or cboVoucher.Text = "LocalPurchase" Or cboVoucher.Text = "ReceiptNote" Then
@@ -415,6 +418,7 @@ Public Class frmStockHistory
                         Dim grfx As Graphics = Me.CreateGraphics()
                         Dim ft As New Font(grd.Font.Name, grd.Font.Size, FontStyle.Bold)
                         Dim mySize As SizeF = grfx.MeasureString(dt.Columns(iCol).Caption, ft)
+                        grfx.Dispose() : ft.Dispose()
                         If grd.Column(iCol + 1).Width < mySize.Width + 10 Then
                             grd.Column(iCol + 1).Width = (mySize.Width + 10)
                         End If
@@ -467,7 +471,7 @@ Public Class frmStockHistory
     ''' <summary>
     ''' Fills the grid from a caller's table, in the same layout as LoadWindow. Dates are formatted
     ''' per cell as short dates and numbers as "0.00". A failure hides the progress bar and status
-    ''' but shows no message.
+    ''' and shows the message.
     ''' </summary>
     Public Sub FillData(ByVal dt As DataTable, ByVal Title As String, Optional ByVal clmnWidth As String = "", Optional ByVal clmnSum As String = "")
         Try
@@ -478,6 +482,7 @@ Public Class frmStockHistory
                 Dim grfx As Graphics = Me.CreateGraphics()
                 Dim ft As New Font(grd.Font.Name, grd.Font.Size, FontStyle.Bold)
                 Dim mySize As SizeF = grfx.MeasureString(dt.Columns(iCol).Caption, ft)
+                grfx.Dispose() : ft.Dispose()
                 If grd.Column(iCol + 1).Width < mySize.Width + 10 Then
                     grd.Column(iCol + 1).Width = (mySize.Width + 10)
                 End If
@@ -507,7 +512,7 @@ Public Class frmStockHistory
             For iRow = 0 To dt.Rows.Count - 1
                 For iCol As Integer = 0 To dt.Columns.Count - 1
                     If dt.Columns(iCol).DataType = New Date().GetType() Then
-                        grd.Cell(iRow + 1, iCol + 1).Text = FormatDateTime(dt.Rows(iRow).Item(iCol), DateFormat.ShortDate)
+                        If Not (IsDBNull(dt.Rows(iRow).Item(iCol))) Then grd.Cell(iRow + 1, iCol + 1).Text = FormatDateTime(dt.Rows(iRow).Item(iCol), DateFormat.ShortDate)
                     ElseIf dt.Columns(iCol).DataType.ToString = "System.Decimal" Or dt.Columns(iCol).DataType.ToString = "System.Double" Then
                         If Not (IsDBNull(dt.Rows(iRow).Item(iCol))) Then grd.Cell(iRow + 1, iCol + 1).Text = Val(dt.Rows(iRow).Item(iCol)).ToString("0.00")
                         grd.Cell(iRow + 1, iCol + 1).Alignment = (FlexCell.AlignmentEnum.MiddleRight)
@@ -551,6 +556,7 @@ Public Class frmStockHistory
         Catch ex As Exception
             pb.Visible = False
             lblStatus.Visible = False
+            MsgBox(ex.Message)
         End Try
         ' This runs after the Try, so the columns are locked even when filling fails.
         For i As Integer = 1 To grd.Cols - 1
@@ -642,12 +648,11 @@ Public Class frmStockHistory
         End If
     End Sub
     ''' <summary>
-    ''' Errors from loading the item list arrive in e.Error and are not shown. When there is no
-    ''' error, e.Error is Nothing and the resulting exception is caught.
+    ''' Errors from loading the item list arrive in e.Error and are shown.
     ''' </summary>
     Private Sub bw_RunWorkerCompleted(ByVal sender As System.Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles bw.RunWorkerCompleted
         Try
-            Dim s As String = e.Error.Message
+            If e.Error IsNot Nothing Then MsgBox(e.Error.Message)
         Catch ex As Exception
 
         End Try
@@ -656,7 +661,7 @@ Public Class frmStockHistory
     ''' Double-click reads the voucher id from grid column 1 and the type from column 4. This holds
     ''' only for the voucher-mode layout, where VchID, Date, VchNo and VchType come first. Blank
     ''' rows and the totals row have no id, so Val gives 0 and nothing opens. Types with no branch
-    ''' below, such as Opening, open nothing, and any error here is swallowed.
+    ''' below, such as Opening, open nothing, and any error here is shown.
     ''' </summary>
     Private Sub grd_MouseDoubleClick(ByVal sender As Object, ByVal e As MouseEventArgs) Handles grd.MouseDoubleClick
         Try
@@ -699,7 +704,7 @@ Public Class frmStockHistory
                 oWindow.Activate()
             End If
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
     End Sub
     ''' <summary>

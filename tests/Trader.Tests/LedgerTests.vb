@@ -14,6 +14,9 @@ Public Class LedgerTests
     Public Sub SavesNewLedgerWithOpeningBalance()
         Dim fm As frmLedger = NewLedger("RAVI TRADERS", "500")
         Assert.AreEqual("", fm.txtLedger.Text, "the form clears for the next ledger")
+        fm.txtLedger.Text = "MANI"
+        Raise(fm.txtAliasName, "OnGotFocus", EventArgs.Empty)
+        Assert.AreEqual("MANI", fm.txtAliasName.Text, "a new ledger's alias follows its name")
         Dim dt As DataTable = Query("SELECT [LedgerId],[AccountGroup],[Type],[OpBalance],[Active] FROM [tblLedger] WHERE [LedgerName]='RAVI TRADERS'")
         Assert.AreEqual(102, dt.Rows(0)("LedgerId"))
         Assert.AreEqual("INDIRECT EXPENSE", dt.Rows(0)("AccountGroup"))
@@ -42,16 +45,18 @@ Public Class LedgerTests
     <Test>
     Public Sub EditRenamesInVouchersAndReplacesOpeningRows()
         NewLedger("RAVI TRADERS", "500")
+        Exec("UPDATE [tblLedger] SET [AliasName]='RAVI' WHERE [LedgerId]=102")
         Exec("INSERT INTO [tblSales] ([InvId],[InvNo],[VchType],[LedgerId],[Party]) VALUES (1,'1','Sales',102,'RAVI TRADERS')")
         Dim fm As frmLedger = Main.EditLedger("RAVI TRADERS")
         Assert.AreEqual("500", fm.txtOpBalance.Text)
         fm.txtLedger.Text = "RAVI AGENCIES"
+        Raise(fm.txtAliasName, "OnGotFocus", EventArgs.Empty)
         fm.chkDebitor.Checked = True
         fm.txtOpBalance.Text = "300"
         fm.btnSave.PerformClick()
         Assert.IsTrue(fm.IsDisposed)
         Assert.AreEqual("RAVI AGENCIES", Scalar("SELECT [Party] FROM [tblSales] WHERE [InvId]=1"))
-        Assert.AreEqual("Dr", Scalar("SELECT [Type] FROM [tblLedger] WHERE [LedgerId]=102"))
+        Assert.AreEqual({"Dr", "RAVI"}, Query("SELECT [Type],[AliasName] FROM [tblLedger] WHERE [LedgerId]=102").Rows(0).ItemArray)
         Dim dt As DataTable = Query("SELECT [DrLID],[AmountD],[AmountC] FROM [tblAccounts] WHERE [TrType]='OpeningBalance' ORDER BY [AccountID]")
         Assert.AreEqual(2, dt.Rows.Count)
         Assert.AreEqual(300, dt.Rows(1)("AmountD"), "Dr puts the ledger's own row on the debit side")

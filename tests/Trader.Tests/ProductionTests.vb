@@ -57,16 +57,25 @@ Public Class ProductionTests
         fm.grdFG.Cell(1, 2).Text = "3"
         GBlockNegativeStock = True
         Press(fm, Keys.F2)
+        GBlockNegativeStock = False
+        fm.cboSalesMan.SelectedIndex = -1
+        Press(fm, Keys.F2)
         Assert.AreEqual({"Please Enter Items to Save", "Qty should be greater than zero", "Select Items Propertly",
-                         "Stock is not enough;Item Name ='FLOUR' Serial No:1"}, Messages)
+                         "Stock is not enough;Item Name ='FLOUR' Serial No:1", "Object reference not set to an instance of an object"}, Messages)
+        Assert.AreEqual(Cursors.Default, fm.Cursor)
         Assert.AreEqual(0, Scalar("SELECT COUNT(*) FROM [tblProduction]"))
+        fm.cboSalesMan.SelectedIndex = 0
+        Press(fm, Keys.F2)
+        Assert.AreEqual(1, Scalar("SELECT COUNT(*) FROM [tblProduction]"), "a failed save leaves no transaction open")
     End Sub
 
     <Test>
     Public Sub WithBarCodesBatchesAreMadeAndChecked()
         AddItems()
         Exec("INSERT INTO [tblBatch] ([BatchId],[BatchType],[AN],[BatchCode],[ItemID],[PRate],[SRate],[MRP],[Active]) VALUES (1,'Normal',1,'RB1',1,22,25,30,'True')")
+        Exec("UPDATE [tblItemMaster] SET [Expiry]='True' WHERE [ItemID]=3")
         BarCode = True
+        GExpiry = True
         Dim fm As frmProduction = OpenFromMenu(Of frmProduction)(Main.ProductionMenuItem)
         fm.grdRM.Cell(1, 4).SetFocus()
         fm.grdRM.Cell(1, 4).Text = "RB1"
@@ -76,7 +85,9 @@ Public Class ProductionTests
         Type(fm.grdFG, 1, 8, "3")
         fm.grdFG.Cell(1, 6).Text = "RB1"
         Press(fm, Keys.F2)
-        Assert.AreEqual({"This Batch ( RB1 ) assigned for another Item ( SlNo:01 )"}, Messages)
+        fm.grdFG.Cell(1, 14).Text = "31-12-2027"
+        Press(fm, Keys.F2)
+        Assert.AreEqual({"You should enter Expiry Date", "This Batch ( RB1 ) assigned for another Item ( SlNo:01 )"}, Messages)
         fm.grdFG.Cell(1, 6).Text = "1002"
         Press(fm, Keys.F2)
         Assert.AreEqual(3, Scalar("SELECT [ItemID] FROM [tblBatch] WHERE [BatchCode]='1002'"))
@@ -86,6 +97,7 @@ Public Class ProductionTests
     <Test>
     Public Sub BrowsingOpensASavedVoucherAndSavingReplacesItsRows()
         AddItems()
+        Exec("UPDATE [tblItemMaster] SET [CRate]=[PRate]+1")
         Dim fm As frmProduction = OpenFromMenu(Of frmProduction)(Main.ProductionMenuItem)
         Enter(fm)
         Press(fm, Keys.F2)
@@ -98,6 +110,7 @@ Public Class ProductionTests
         Assert.AreEqual(2, Scalar("SELECT COUNT(*) FROM [tblPurchaseItem]"))
         Assert.AreEqual(3, Scalar("SELECT COUNT(*) FROM [tblStockHistory]"))
         Assert.AreEqual(6.5, Scalar("SELECT [QtyOut] FROM [tblProduction]"))
+        Assert.AreEqual({21, 41, 101}, Query("SELECT [CRate] FROM [tblStockHistory] ORDER BY [StockHisId]").Rows.Cast(Of DataRow)().Select(Function(r) CDbl(r(0))).ToArray(), "the cost rates stay")
     End Sub
 
     <Test>

@@ -93,6 +93,7 @@ Public Class StockHistoryTests
             ' The history row's own date lies outside the range; the header's date counts.
             Stock(Types(i), FyStartDate.AddYears(-1), i + 1, 1, 1, 0, 5)
         Next
+        Exec("UPDATE [tblStockHistory] SET [FreeQtyIN]=2")
         Dim fm As frmStockHistory = OpenStockHistory()
         ChooseItem(fm, "1")
         For i As Integer = 0 To Types.Length - 1
@@ -101,6 +102,7 @@ Public Class StockHistoryTests
             Assert.AreEqual(5, fm.grd.Rows, Types(i))
             Assert.AreEqual({(i + 1).ToString(), "N" & i, Types(i)}, {fm.grd.Cell(1, 1).Text, fm.grd.Cell(1, 3).Text, fm.grd.Cell(1, 4).Text})
             Assert.AreEqual(HeaderDate, CDate(fm.grd.Cell(1, 2).Text))
+            Assert.AreEqual({3, 15}, {Val(fm.grd.Cell(1, 7).Text), Val(fm.grd.Cell(1, 14).Text)}, "SOH and SOH Value count the free quantity")
         Next
     End Sub
 
@@ -146,11 +148,14 @@ Public Class StockHistoryTests
         Dim dt As New DataTable
         dt.Columns.Add("Name")
         dt.Columns.Add("Amount", GetType(Decimal))
-        dt.Rows.Add("A", 1.25D)
-        dt.Rows.Add("B", 2D)
-        dt.Rows.Add("C", 3D)
+        dt.Columns.Add("Date", GetType(Date))
+        dt.Rows.Add("A", 1.25D, FyStartDate)
+        dt.Rows.Add("B", 2D, DBNull.Value)
+        dt.Rows.Add("C", 3D, FyStartDate)
         fm.FillData(dt, "Amounts")
         Assert.AreEqual("1.25", fm.grd.Cell(1, 2).Text)
+        Assert.AreEqual({"", "C"}, {fm.grd.Cell(2, 3).Text, fm.grd.Cell(3, 1).Text}, "a row with no date is filled")
         Assert.AreEqual("6.25", fm.grd.Cell(5, 2).Text)
+        Assert.IsEmpty(Messages)
     End Sub
 End Class

@@ -138,8 +138,8 @@ Public Class VoucherTests
     Public Sub CashBillLocksCardAndUPI()
         PutVouchers()
         Dim Locked As New List(Of Boolean)
-        CashDesk(OpenPOS(2), Sub(cd) Locked.AddRange({cd.txtCardAmt.ReadOnly, cd.txtUPIAmt.ReadOnly}))
-        CashDesk(OpenPOS(3), Sub(cd) Locked.AddRange({cd.txtCardAmt.ReadOnly, cd.txtUPIAmt.ReadOnly}))
-        CollectionAssert.AreEqual({True, True, False, False}, Locked)
+        CashDesk(OpenPOS(2), Sub(cd) Locked.AddRange({cd.txtCardAmt.ReadOnly, cd.txtUPIAmt.ReadOnly, Not cd.cboBank.Enabled}))
+        CashDesk(OpenPOS(3), Sub(cd) Locked.AddRange({cd.txtCardAmt.ReadOnly, cd.txtUPIAmt.ReadOnly, Not cd.cboBank.Enabled}))
+        CollectionAssert.AreEqual({True, True, True, False, False, False}, Locked)
     End Sub
 End Class
