@@ -651,11 +651,7 @@ Public Class frmStockHistory
     ''' Errors from loading the item list arrive in e.Error and are shown.
     ''' </summary>
     Private Sub bw_RunWorkerCompleted(ByVal sender As System.Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles bw.RunWorkerCompleted
-        Try
-            If e.Error IsNot Nothing Then MsgBox(e.Error.Message)
-        Catch ex As Exception
-
-        End Try
+        If e.Error IsNot Nothing Then MsgBox(e.Error.Message)
     End Sub
     ''' <summary>
     ''' Double-click reads the voucher id from grid column 1 and the type from column 4. This holds
