@@ -9,8 +9,7 @@ Public Class frmProduction
 
     ''' <summary>
     ''' Raw-material grid columns 0 to 15. The finished-goods grid shares columns 0 to 3 (SNo, BId,
-    ''' IId, BCT) and uses the f-prefixed constants from 4 on. Literal numbers in the grdRM code
-    ''' follow this list.
+    ''' IId, BCT) and uses the f-prefixed constants from 4 on.
     ''' </summary>
     Public Const SNo As Integer = 0
     Public Const BId As Integer = 1
@@ -24,8 +23,8 @@ Public Class frmProduction
     Public Const SRat As Integer = 9
     Public Const CRat As Integer = 10
     Public Const MRP As Integer = 11
-    Public Const EXD As Integer = 12 'Expiry Duration
-    Public Const Exp As Integer = 13 'Expiry
+    Public Const EXD As Integer = 12 'Expiry Date
+    Public Const Exp As Integer = 13 'Item has an expiry
     Public Const Amt As Integer = 14
     Public Const RSoh As Integer = 15
 
@@ -43,8 +42,8 @@ Public Class frmProduction
     Public Const fSRat As Integer = 11
     Public Const fCRat As Integer = 12
     Public Const fMRP As Integer = 13
-    Public Const fEXD As Integer = 14   'Expiry Duration
-    Public Const fExp As Integer = 15   'Expiry
+    Public Const fEXD As Integer = 14   'Expiry Date
+    Public Const fExp As Integer = 15   'Item has an expiry
     Public Const fAmt As Integer = 16
     Public Const ABC As Integer = 17
     Public Const NBc As Integer = 18
@@ -139,7 +138,7 @@ Public Class frmProduction
                 If AdvancedSearch = False Then
                     FillItemData(grdFG.ComboBox(fICo), "SELECT [ItemID],[ItemCode] FROM [tblItemMaster] WHERE [Active]='True'", True)
                 End If
-                FillItemData(grdRM.ComboBox(5), "SELECT [ItemID],[ItemCode] FROM [tblItemMaster] WHERE [Active]='True'", True)
+                FillItemData(grdRM.ComboBox(ICo), "SELECT [ItemID],[ItemCode] FROM [tblItemMaster] WHERE [Active]='True'", True)
             End If
             Bind()
             NewEntry()
@@ -232,12 +231,12 @@ Public Class frmProduction
             ' code.
             flgLoad = True
             With grdRM
-                .Cell(.Rows - 1, 1).Text = dRow.Item("BatchId").ToString()
-                .Cell(.Rows - 1, 3).Text = dRow.Item("BatchType").ToString()
-                .Cell(.Rows - 1, 4).Text = dRow.Item("BatchCode").ToString()
-                .Cell(.Rows - 1, 2).Text = dRow.Item("ItemId").ToString()
-                .Cell(.Rows - 1, 5).Text = dRow.Item("ItemCode").ToString()
-                .Cell(.Rows - 1, 6).Text = dRow.Item("ItemName").ToString()
+                .Cell(.Rows - 1, BId).Text = dRow.Item("BatchId").ToString()
+                .Cell(.Rows - 1, BCT).Text = dRow.Item("BatchType").ToString()
+                .Cell(.Rows - 1, BCo).Text = dRow.Item("BatchCode").ToString()
+                .Cell(.Rows - 1, IId).Text = dRow.Item("ItemId").ToString()
+                .Cell(.Rows - 1, ICo).Text = dRow.Item("ItemCode").ToString()
+                .Cell(.Rows - 1, INa).Text = dRow.Item("ItemName").ToString()
                 .Cell(.Rows - 1, Qty).Text = dRow.Item("Qty").ToString()
                 .Cell(.Rows - 1, PRat).Text = dRow.Item("PRate").ToString()
                 .Cell(.Rows - 1, CRat).Text = dRow.Item("CRate").ToString()
@@ -287,7 +286,7 @@ Public Class frmProduction
                 .Cell(0, Amt).Text = "Amount"
                 .Cell(0, EXD).Text = "Expiry"
                 .Cell(0, Exp).Text = "blnExpiry"
-                .Cell(0, 15).Text = "SOH"
+                .Cell(0, RSoh).Text = "SOH"
             End With
 
             'Position and Size
@@ -362,54 +361,54 @@ Public Class frmProduction
             fg.Column(fSoh).Alignment = AlignmentEnum.MiddleRight
 
             With grdRM
-                .Column(5).Width = 200
-                .Column(6).Width = 150
-                .Column(4).Width = 150
-                .Column(12).Width = 90
-                .Column(14).Width = 100
+                .Column(ICo).Width = 200
+                .Column(INa).Width = 150
+                .Column(BCo).Width = 150
+                .Column(EXD).Width = 90
+                .Column(Amt).Width = 100
                 'Hide Columns
-                .Column(1).Visible = False
-                .Column(4).Visible = False
-                .Column(2).Visible = False
-                .Column(10).Visible = False
-                .Column(3).Visible = False
-                .Column(12).Visible = False
-                .Column(13).Visible = False
+                .Column(BId).Visible = False
+                .Column(BCo).Visible = False
+                .Column(IId).Visible = False
+                .Column(CRat).Visible = False
+                .Column(BCT).Visible = False
+                .Column(EXD).Visible = False
+                .Column(Exp).Visible = False
 
                 If BarCode Then
-                    .Column(4).Visible = True
-                    .Column(5).Locked = True
+                    .Column(BCo).Visible = True
+                    .Column(ICo).Locked = True
                 Else
-                    .Column(5).CellType = CellTypeEnum.ComboBox
-                    .ComboBox(5).AutoComplete = True
+                    .Column(ICo).CellType = CellTypeEnum.ComboBox
+                    .ComboBox(ICo).AutoComplete = True
 
                 End If
-                If GExpiry Then .Column(12).Visible = True
+                If GExpiry Then .Column(EXD).Visible = True
 
-                .Column(6).Locked = True
-                .Column(11).Locked = True
-                .Column(14).Locked = True
-                .Column(15).Locked = True
+                .Column(INa).Locked = True
+                .Column(MRP).Locked = True
+                .Column(Amt).Locked = True
+                .Column(RSoh).Locked = True
                 'Size
-                .Column(7).MaxLength = 10
-                .Column(7).Mask = MaskEnum.Numeric
-                .Column(7).DecimalLength = GQtyRound
-                .Column(8).MaxLength = 10
-                .Column(8).Mask = MaskEnum.Numeric
-                .Column(8).DecimalLength = GPriceRound
-                .Column(9).MaxLength = 10
-                .Column(9).Mask = MaskEnum.Numeric
-                .Column(9).DecimalLength = GPriceRound
-                .Column(11).MaxLength = 10
-                .Column(11).Mask = MaskEnum.Numeric
-                .Column(11).DecimalLength = GPriceRound
+                .Column(Qty).MaxLength = 10
+                .Column(Qty).Mask = MaskEnum.Numeric
+                .Column(Qty).DecimalLength = GQtyRound
+                .Column(PRat).MaxLength = 10
+                .Column(PRat).Mask = MaskEnum.Numeric
+                .Column(PRat).DecimalLength = GPriceRound
+                .Column(SRat).MaxLength = 10
+                .Column(SRat).Mask = MaskEnum.Numeric
+                .Column(SRat).DecimalLength = GPriceRound
+                .Column(MRP).MaxLength = 10
+                .Column(MRP).Mask = MaskEnum.Numeric
+                .Column(MRP).DecimalLength = GPriceRound
                 'Alignment
-                .Column(7).Alignment = AlignmentEnum.MiddleRight
-                .Column(8).Alignment = AlignmentEnum.MiddleRight
-                .Column(9).Alignment = AlignmentEnum.MiddleRight
-                .Column(11).Alignment = AlignmentEnum.MiddleRight
-                .Column(14).Alignment = AlignmentEnum.MiddleRight
-                .Column(15).Alignment = AlignmentEnum.MiddleRight
+                .Column(Qty).Alignment = AlignmentEnum.MiddleRight
+                .Column(PRat).Alignment = AlignmentEnum.MiddleRight
+                .Column(SRat).Alignment = AlignmentEnum.MiddleRight
+                .Column(MRP).Alignment = AlignmentEnum.MiddleRight
+                .Column(Amt).Alignment = AlignmentEnum.MiddleRight
+                .Column(RSoh).Alignment = AlignmentEnum.MiddleRight
 
             End With
 
@@ -436,19 +435,18 @@ Public Class frmProduction
 
 #Region "Combo Box Click"
     ''' <summary>
-    ''' Column 4 is the item code and column 6 the batch code. Errors from an empty selection are
-    ''' ignored.
+    ''' Handles the item-code and batch-code combos. Errors from an empty selection are ignored.
     ''' </summary>
     Sub grd_ComboClick(ByVal Sender As Object, ByVal e As Grid.ComboClickEventArgs) Handles grdFG.ComboClick
 
         Try
-            If grdFG.ActiveCell.Col = 4 Then
-                Dim ItemID As Integer = CType(grdFG.ComboBox(4).Items.Item(grdFG.ComboBox(4).SelectedIndex), ValueDescriptionPair).Value
+            If grdFG.ActiveCell.Col = fICo Then
+                Dim ItemID As Integer = CType(grdFG.ComboBox(fICo).Items.Item(grdFG.ComboBox(fICo).SelectedIndex), ValueDescriptionPair).Value
                 ItemLoad(ItemID)
 
             End If
-            If grdFG.ActiveCell.Col = 6 Then
-                Dim BatchCode As String = grdFG.ComboBox(6).GetItemText(grdFG.ComboBox(6).SelectedIndex)
+            If grdFG.ActiveCell.Col = fBCo Then
+                Dim BatchCode As String = grdFG.ComboBox(fBCo).GetItemText(grdFG.ComboBox(fBCo).SelectedIndex)
                 BatchRateLoad(BatchCode)
             End If
 
@@ -487,10 +485,10 @@ Public Class frmProduction
         Try
             Dim NewID As Integer = obj.GetID("SELECT [ItemID] FROM [tblItemMaster] WHERE [ItemCode]='" & SqlText(DisplayMember) & "'")
             If AdvancedSearch = False Then
-                grdFG.ComboBox(4).Items.Add(New ValueDescriptionPair(NewID, DisplayMember))
+                grdFG.ComboBox(fICo).Items.Add(New ValueDescriptionPair(NewID, DisplayMember))
             End If
 
-            grdFG.Cell(grdFG.ActiveCell.Row, 4).Text = DisplayMember
+            grdFG.Cell(grdFG.ActiveCell.Row, fICo).Text = DisplayMember
             ItemLoad(NewID)
 
         Catch ex As Exception
@@ -539,9 +537,9 @@ Public Class frmProduction
                     grdFG.Cell(ActiveRow, ABC).Text = NewBC
 
                     Dim ds As DataSet = obj.ExcuteSelectQuery("SELECT [BatchCode] FROM [tblBatch] WHERE [Active]='True' AND [ItemID]=" & ItemID & " ORDER BY [BatchCode]")
-                    grdFG.ComboBox(6).Items.Clear()
+                    grdFG.ComboBox(fBCo).Items.Clear()
                     For Each ddr As DataRow In ds.Tables(0).Rows
-                        grdFG.ComboBox(6).Items.Add(ddr.Item("BatchCode").ToString())
+                        grdFG.ComboBox(fBCo).Items.Add(ddr.Item("BatchCode").ToString())
                     Next
                 Else
                     grdFG.Cell(ActiveRow, fBCo).Text = dr.Item("BatchCode").ToString()
@@ -553,15 +551,15 @@ Public Class frmProduction
             End If
 
             If grdFG.ActiveCell.Row = grdFG.Rows - 1 Then grdFG.Rows = grdFG.Rows + 1
-            grdFG.Cell(grdFG.ActiveCell.Row, 8).SetFocus()
-            If BarCode Then grdRM.Cell(grdRM.Rows - 1, 6).SetFocus()
+            grdFG.Cell(grdFG.ActiveCell.Row, fQty).SetFocus()
+            If BarCode Then grdRM.Cell(grdRM.Rows - 1, INa).SetFocus()
 
         Next
 
     End Sub
 
     ''' <summary>
-    ''' Fills the raw-material row from the item picked in the item-code combo (column 5). The SOH
+    ''' Fills the raw-material row from the item picked in the item-code combo. The SOH
     ''' here leaves out free quantities.
     ''' </summary>
     Sub grd_ComboClickP(ByVal Sender As Object, ByVal e As Grid.ComboClickEventArgs) Handles grdRM.ComboClick
@@ -569,23 +567,23 @@ Public Class frmProduction
 
         Try
             Dim ActiveRow As Integer = grdRM.ActiveCell.Row
-            Dim ItemID As Integer = CType(grdRM.ComboBox(5).Items.Item(grdRM.ComboBox(5).SelectedIndex), ValueDescriptionPair).Value
+            Dim ItemID As Integer = CType(grdRM.ComboBox(ICo).Items.Item(grdRM.ComboBox(ICo).SelectedIndex), ValueDescriptionPair).Value
             Dim sqry As String = "SELECT [ItemName],[MRP],[SRate],[SIncl],[PRate],[CRate] FROM [tblItemMaster] WHERE [ItemID]=" & ItemID
 
             Dim dt As DataTable = obj.GetDataTable(sqry, False)
             Dim dr As DataRow 'Row of Data Table
 
             For Each dr In dt.Rows
-                grdRM.Cell(ActiveRow, 2).Text = ItemID.ToString()
-                grdRM.Cell(ActiveRow, 6).Text = dr.Item("ItemName").ToString()
-                grdRM.Cell(ActiveRow, 11).Text = dr.Item("MRP").ToString()
-                grdRM.Cell(ActiveRow, 8).Text = dr.Item("PRate").ToString()
-                grdRM.Cell(ActiveRow, 9).Text = dr.Item("SRate").ToString()
-                grdRM.Cell(ActiveRow, 10).Text = dr.Item("CRate").ToString()
+                grdRM.Cell(ActiveRow, IId).Text = ItemID.ToString()
+                grdRM.Cell(ActiveRow, INa).Text = dr.Item("ItemName").ToString()
+                grdRM.Cell(ActiveRow, MRP).Text = dr.Item("MRP").ToString()
+                grdRM.Cell(ActiveRow, PRat).Text = dr.Item("PRate").ToString()
+                grdRM.Cell(ActiveRow, SRat).Text = dr.Item("SRate").ToString()
+                grdRM.Cell(ActiveRow, CRat).Text = dr.Item("CRate").ToString()
                 ' This stock figure is what the negative-stock check in Save compares against Qty.
-                grdRM.Cell(ActiveRow, 15).Text = obj.QOH("SELECT SUM([QtyIN]- [QtyOut]) AS Balance FROM [tblStockHistory] WHERE [ItemId]=" & ItemID)
+                grdRM.Cell(ActiveRow, RSoh).Text = obj.QOH("SELECT SUM([QtyIN]- [QtyOut]) AS Balance FROM [tblStockHistory] WHERE [ItemId]=" & ItemID)
                 If grdRM.ActiveCell.Row = grdRM.Rows - 1 Then grdRM.Rows = grdRM.Rows + 1
-                grdRM.Cell(grdRM.ActiveCell.Row, 7).SetFocus()
+                grdRM.Cell(grdRM.ActiveCell.Row, Qty).SetFocus()
             Next
 
         Catch ex As Exception
@@ -606,7 +604,7 @@ Public Class frmProduction
     End Sub
 
     Sub CalculationP(ByVal e As Integer)
-        grdRM.Cell(e, Amt).Text = Math.Round(Val(grdRM.Cell(e, 7).Text) * Val(grdRM.Cell(e, 8).Text), GCurrencyRound)
+        grdRM.Cell(e, Amt).Text = Math.Round(Val(grdRM.Cell(e, Qty).Text) * Val(grdRM.Cell(e, PRat).Text), GCurrencyRound)
         SummationP()
     End Sub
 
@@ -625,18 +623,18 @@ Public Class frmProduction
     End Sub
 
     ''' <summary>
-    ''' Qty Out totals the raw-material Qty column (7) for rows 1 to Rows-2.
+    ''' Qty Out totals the raw-material Qty column for rows 1 to Rows-2.
     ''' </summary>
     Sub SummationP()
         lblQtyOut.Text = 0
         For l As Integer = 1 To grdRM.Rows - 2
-            lblQtyOut.Text = Val(lblQtyOut.Text) + Val(grdRM.Cell(l, 7).Text)
+            lblQtyOut.Text = Val(lblQtyOut.Text) + Val(grdRM.Cell(l, Qty).Text)
         Next
 
     End Sub
 
     Private Sub grd_KeyDown(ByVal Sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles grdFG.KeyDown
-        If grdFG.ActiveCell.Col = 4 Then
+        If grdFG.ActiveCell.Col = fICo Then
             If e.KeyCode = Keys.F3 Then
                 Dim fm As New frmItem
                 fm.MdiParent = frmMain
@@ -646,7 +644,7 @@ Public Class frmProduction
             End If
 
             If e.KeyCode = Keys.F4 Then
-                Dim ID As Integer = Val(grdFG.Cell(grdFG.ActiveCell.Row, 2).Text)
+                Dim ID As Integer = Val(grdFG.Cell(grdFG.ActiveCell.Row, IId).Text)
                 If ID = 0 Then Exit Sub
                 Dim fm As New frmItem
                 fm.MdiParent = frmMain
@@ -676,7 +674,7 @@ Public Class frmProduction
     Private Sub grdSales_KeyPress(ByVal Sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles grdFG.KeyPress
         Try
             If AdvancedSearch Then
-                If grdFG.ActiveCell.Col = 4 Then
+                If grdFG.ActiveCell.Col = fICo Then
                     If Char.IsLetterOrDigit(e.KeyChar) Then
                         frmItemSearch.MdiParent = Me.MdiParent
                         frmItemSearch.Search(e.KeyChar, Me, "Production")
@@ -703,15 +701,14 @@ Public Class frmProduction
     End Sub
     Private Sub grd_KeyUp(ByVal Sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles grdFG.KeyUp
 
-        ' Columns 7, 8 and 11 here are Mul, Qty and S.Rate. Any key in them recalculates the row.
-        If grdFG.ActiveCell.Col = 8 Or grdFG.ActiveCell.Col = 11 Or grdFG.ActiveCell.Col = 7 Then CalculationS(grdFG.ActiveCell.Row)
+        ' Any key in Mul, Qty or S.Rate recalculates the row.
+        If grdFG.ActiveCell.Col = fQty Or grdFG.ActiveCell.Col = fSRat Or grdFG.ActiveCell.Col = Mul Then CalculationS(grdFG.ActiveCell.Row)
 
     End Sub
 
     Private Sub grd_KeyUpP(ByVal Sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles grdRM.KeyUp
 
-        ' Columns 7 and 8 are raw-material Qty and P.Rate.
-        If grdRM.ActiveCell.Col = 7 Or grdRM.ActiveCell.Col = 8 Then CalculationP(grdRM.ActiveCell.Row)
+        If grdRM.ActiveCell.Col = Qty Or grdRM.ActiveCell.Col = PRat Then CalculationP(grdRM.ActiveCell.Row)
 
     End Sub
 
@@ -777,11 +774,11 @@ Public Class frmProduction
         End If
 
         For i As Integer = 1 To grdRM.Rows - 2
-            If Val(grdRM.Cell(i, 7).Text) = 0 Then ZQty = True
-            If Val(grdRM.Cell(i, 2).Text) = 0 Then IdFlg = True
+            If Val(grdRM.Cell(i, Qty).Text) = 0 Then ZQty = True
+            If Val(grdRM.Cell(i, IId).Text) = 0 Then IdFlg = True
             If BarCode Then
-                If grdRM.Cell(i, 4).Text = "" Then BatchFlg = True
-                If grdRM.Cell(i, 13).Text = "True" And Trim(grdRM.Cell(i, 12).Text) = "" Then ExpFlg = True
+                If grdRM.Cell(i, BCo).Text = "" Then BatchFlg = True
+                If grdRM.Cell(i, Exp).Text = "True" And Trim(grdRM.Cell(i, EXD).Text) = "" Then ExpFlg = True
             End If
         Next
 
@@ -819,13 +816,13 @@ Public Class frmProduction
         ' -3 and is rejected.
         If GBlockNegativeStock And EditMode = False Then
             For i As Integer = 1 To grdRM.Rows - 2
-                If Val(grdRM.Cell(i, 15).Text) < 0 Then
-                    MsgBox("Negative Stock is not allowed;Item Name ='" & grdRM.Cell(i, 6).Text & "' Serial No:" & (i).ToString())
+                If Val(grdRM.Cell(i, RSoh).Text) < 0 Then
+                    MsgBox("Negative Stock is not allowed;Item Name ='" & grdRM.Cell(i, INa).Text & "' Serial No:" & (i).ToString())
                     Exit Sub
                 Else
                     If Not MFlg1 Then
-                        If Val(grdRM.Cell(i, 15).Text) - Val(grdRM.Cell(i, 7).Text) < 0 Then
-                            MsgBox("Stock is not enough;Item Name ='" & grdRM.Cell(i, 6).Text & "' Serial No:" & (i).ToString())
+                        If Val(grdRM.Cell(i, RSoh).Text) - Val(grdRM.Cell(i, Qty).Text) < 0 Then
+                            MsgBox("Stock is not enough;Item Name ='" & grdRM.Cell(i, INa).Text & "' Serial No:" & (i).ToString())
                             Exit Sub
                         End If
                     End If
@@ -844,12 +841,12 @@ Public Class frmProduction
             ' as not new.
             For k As Integer = 1 To grdFG.Rows - 2
                 If grdFG.Cell(k, BCT).Text = "Normal" Then
-                    Dim bExist As Boolean = obj.isExist("SELECT [ItemID] FROM [tblBatch] WHERE [BatchCode]='" & SqlText(grdFG.Cell(k, 6).Text) & "'")
+                    Dim bExist As Boolean = obj.isExist("SELECT [ItemID] FROM [tblBatch] WHERE [BatchCode]='" & SqlText(grdFG.Cell(k, fBCo).Text) & "'")
                     If bExist Then
                         grdFG.Cell(k, NBc).Text = "False"
                     Else
                         BatchID = BatchID + 1
-                        grdFG.Cell(k, 6).Text = GPrefixBatch & (NewBC + BatchID).ToString()
+                        grdFG.Cell(k, fBCo).Text = GPrefixBatch & (NewBC + BatchID).ToString()
                     End If
                 End If
             Next
@@ -901,7 +898,7 @@ Public Class frmProduction
 
             'PurchaseItem Table Update
             For i As Integer = 1 To grdRM.Rows - 2
-                sqry = "INSERT INTO [tblPurchaseItem]  ([VchId],[SlNo],[BatchId],[BatchType],[BatchCode],[ItemId],[ItemCode],[ItemName],[Qty],[PRate],[CRate],[SRate],[MRP],[Amount],[ExpDate],[blnExp]) VALUES(" & VchID & "," & i & "," & Val(grdRM.Cell(i, 1).Text) & ",'" & SqlText(grdRM.Cell(i, 3).Text) & "','" & SqlText(grdRM.Cell(i, 4).Text) & "'," & Val(grdRM.Cell(i, 2).Text) & ",'" & SqlText(grdRM.Cell(i, 5).Text) & "','" & SqlText(grdRM.Cell(i, 6).Text) & "'," & Val(grdRM.Cell(i, 7).Text) & "," & Val(grdRM.Cell(i, 8).Text) & "," & Val(grdRM.Cell(i, 10).Text) & "," & Val(grdRM.Cell(i, 9).Text) & "," & Val(grdRM.Cell(i, 11).Text) & "," & Val(grdRM.Cell(i, 14).Text) & ",'" & SqlText(grdRM.Cell(i, 12).Text) & "','" & SqlText(grdRM.Cell(i, 13).Text) & "')"
+                sqry = "INSERT INTO [tblPurchaseItem]  ([VchId],[SlNo],[BatchId],[BatchType],[BatchCode],[ItemId],[ItemCode],[ItemName],[Qty],[PRate],[CRate],[SRate],[MRP],[Amount],[ExpDate],[blnExp]) VALUES(" & VchID & "," & i & "," & Val(grdRM.Cell(i, BId).Text) & ",'" & SqlText(grdRM.Cell(i, BCT).Text) & "','" & SqlText(grdRM.Cell(i, BCo).Text) & "'," & Val(grdRM.Cell(i, IId).Text) & ",'" & SqlText(grdRM.Cell(i, ICo).Text) & "','" & SqlText(grdRM.Cell(i, INa).Text) & "'," & Val(grdRM.Cell(i, Qty).Text) & "," & Val(grdRM.Cell(i, PRat).Text) & "," & Val(grdRM.Cell(i, CRat).Text) & "," & Val(grdRM.Cell(i, SRat).Text) & "," & Val(grdRM.Cell(i, MRP).Text) & "," & Val(grdRM.Cell(i, Amt).Text) & ",'" & SqlText(grdRM.Cell(i, EXD).Text) & "','" & SqlText(grdRM.Cell(i, Exp).Text) & "')"
                 If obj.ExecuteQuery(sqry) = 0 Then MdFlg = True
             Next
 
@@ -932,7 +929,7 @@ Public Class frmProduction
                 ' maximum. Moving this read out of the loop would give every row the same id.
                 Dim HisID As Integer = obj.GetMaxID("[StockHisId]", "[tblStockHistory]")
                 sqry = "INSERT INTO [tblStockHistory]([StockHisId],[VchType],[VchDate],[RefId],[ItemID],[BatchId],[BatchType],[BatchCode],[QtyOut],[PRate],[CRate],[SRate],[MRP],[ExpDate],[PValue])" & _
-                       "VALUES (" & HisID & ",'Production','" & dtpDate.Value.Date & "'," & VchID & "," & Val(grdRM.Cell(i, 2).Text) & "," & Val(grdRM.Cell(i, 1).Text) & ",'" & SqlText(grdRM.Cell(i, 3).Text) & "','" & SqlText(grdRM.Cell(i, 4).Text) & "'," & Val(grdRM.Cell(i, 7).Text) & "," & Val(grdRM.Cell(i, 8).Text) & "," & Val(grdRM.Cell(i, 10).Text) & "," & Val(grdRM.Cell(i, 9).Text) & "," & Val(grdRM.Cell(i, 11).Text) & ",'" & SqlText(grdRM.Cell(i, 12).Text) & "'," & Val(grdRM.Cell(i, 8).Text) * Val(grdRM.Cell(i, 7).Text) & ")"
+                       "VALUES (" & HisID & ",'Production','" & dtpDate.Value.Date & "'," & VchID & "," & Val(grdRM.Cell(i, IId).Text) & "," & Val(grdRM.Cell(i, BId).Text) & ",'" & SqlText(grdRM.Cell(i, BCT).Text) & "','" & SqlText(grdRM.Cell(i, BCo).Text) & "'," & Val(grdRM.Cell(i, Qty).Text) & "," & Val(grdRM.Cell(i, PRat).Text) & "," & Val(grdRM.Cell(i, CRat).Text) & "," & Val(grdRM.Cell(i, SRat).Text) & "," & Val(grdRM.Cell(i, MRP).Text) & ",'" & SqlText(grdRM.Cell(i, EXD).Text) & "'," & Val(grdRM.Cell(i, PRat).Text) * Val(grdRM.Cell(i, Qty).Text) & ")"
                 If obj.ExecuteQuery(sqry) = 0 Then MdFlg = True
             Next
 
@@ -1137,23 +1134,23 @@ Public Class frmProduction
         Try
             Dim NewID As Integer = obj.GetID("SELECT [ItemID] FROM [tblItemMaster] WHERE [ItemCode]='" & SqlText(DisplayMember) & "'")
             If AdvancedSearch = False Then
-                grdRM.ComboBox(5).Items.Add(New ValueDescriptionPair(NewID, DisplayMember))
+                grdRM.ComboBox(ICo).Items.Add(New ValueDescriptionPair(NewID, DisplayMember))
             End If
-            grdRM.Cell(grdRM.ActiveCell.Row, 5).Text = DisplayMember
+            grdRM.Cell(grdRM.ActiveCell.Row, ICo).Text = DisplayMember
 
             Dim sqry As String = "SELECT [ItemName],[MRP],[SRate],[SIncl],[PRate],[CRate] FROM [tblItemMaster] WHERE [ItemID]=" & NewID
             Dim dt As DataTable = obj.GetDataTable(sqry, False)
             Dim dr As DataRow 'Row of Data Table
 
             For Each dr In dt.Rows
-                grdRM.Cell(grdRM.ActiveCell.Row, 2).Text = NewID.ToString()
-                grdRM.Cell(grdRM.ActiveCell.Row, 6).Text = dr.Item("ItemName").ToString()
-                grdRM.Cell(grdRM.ActiveCell.Row, 11).Text = dr.Item("MRP").ToString()
-                grdRM.Cell(grdRM.ActiveCell.Row, 8).Text = dr.Item("PRate").ToString()
-                grdRM.Cell(grdRM.ActiveCell.Row, 9).Text = dr.Item("SRate").ToString()
-                grdRM.Cell(grdRM.ActiveCell.Row, 10).Text = dr.Item("CRate").ToString()
+                grdRM.Cell(grdRM.ActiveCell.Row, IId).Text = NewID.ToString()
+                grdRM.Cell(grdRM.ActiveCell.Row, INa).Text = dr.Item("ItemName").ToString()
+                grdRM.Cell(grdRM.ActiveCell.Row, MRP).Text = dr.Item("MRP").ToString()
+                grdRM.Cell(grdRM.ActiveCell.Row, PRat).Text = dr.Item("PRate").ToString()
+                grdRM.Cell(grdRM.ActiveCell.Row, SRat).Text = dr.Item("SRate").ToString()
+                grdRM.Cell(grdRM.ActiveCell.Row, CRat).Text = dr.Item("CRate").ToString()
                 If grdRM.ActiveCell.Row = grdRM.Rows - 1 Then grdRM.Rows = grdRM.Rows + 1
-                grdRM.Cell(grdRM.ActiveCell.Row, 7).SetFocus()
+                grdRM.Cell(grdRM.ActiveCell.Row, Qty).SetFocus()
 
             Next
 
@@ -1301,10 +1298,9 @@ Public Class frmProduction
     End Sub
 
     Private Sub grd_MouseDoubleClickS(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles grdFG.MouseDoubleClick
-        ' Column 5 is Item Name. The item id comes from column 2 (IId), and rows without one are
-        ' ignored.
-        If grdFG.ActiveCell.Col = 5 Then
-            Dim ID As Integer = Val(grdFG.Cell(grdFG.ActiveCell.Row, 2).Text)
+        ' Rows without an item id are ignored.
+        If grdFG.ActiveCell.Col = fINa Then
+            Dim ID As Integer = Val(grdFG.Cell(grdFG.ActiveCell.Row, IId).Text)
             If ID = 0 Then Exit Sub
             frmItem.LoadWindow(True, ID, True, Me)
             frmItem.MdiParent = frmMain
@@ -1332,15 +1328,15 @@ Public Class frmProduction
 
     ''' <summary>
     ''' The guards skip empty cells, rows being loaded from a saved voucher, and the header row.
-    ''' Only the batch-code column (4) triggers a lookup.
+    ''' Only the batch-code column triggers a lookup.
     ''' </summary>
     Private Sub grdPurchase_CellChange(ByVal Sender As Object, ByVal e As Grid.CellChangeEventArgs) Handles grdRM.CellChange
 
         If Trim(grdRM.Cell(e.Row, e.Col).Text) = "" Then Exit Sub
         If flgLoad Then Exit Sub
         If e.Row = 0 Then Exit Sub
-        If e.Col = 4 Then
-            BachLoad(grdRM.Cell(e.Row, 4).Text)
+        If e.Col = BCo Then
+            BachLoad(grdRM.Cell(e.Row, BCo).Text)
         End If
     End Sub
 
@@ -1362,24 +1358,24 @@ Public Class frmProduction
 
         For Each dRow As DataRow In ds.Tables(0).Rows
 
-            grdRM.Cell(grdRM.ActiveCell.Row, 1).Text = dRow.Item("BatchId").ToString()
-            grdRM.Cell(grdRM.ActiveCell.Row, 3).Text = dRow.Item("BarCodeType").ToString()
-            grdRM.Cell(grdRM.ActiveCell.Row, 2).Text = dRow.Item("ItemID").ToString()
+            grdRM.Cell(grdRM.ActiveCell.Row, BId).Text = dRow.Item("BatchId").ToString()
+            grdRM.Cell(grdRM.ActiveCell.Row, BCT).Text = dRow.Item("BarCodeType").ToString()
+            grdRM.Cell(grdRM.ActiveCell.Row, IId).Text = dRow.Item("ItemID").ToString()
             grdRM.Cell(grdRM.ActiveCell.Row, ICo).Text = dRow.Item("ItemCode").ToString()
             grdRM.Cell(grdRM.ActiveCell.Row, INa).Text = dRow.Item("ItemName").ToString()
             grdRM.Cell(grdRM.ActiveCell.Row, MRP).Text = dRow.Item("MRP").ToString()
-            grdRM.Cell(grdRM.ActiveCell.Row, 8).Text = dRow.Item("PRate").ToString()
-            grdRM.Cell(grdRM.ActiveCell.Row, 9).Text = dRow.Item("SRate").ToString()
-            grdRM.Cell(grdRM.ActiveCell.Row, 10).Text = dRow.Item("CRate").ToString()
-            grdRM.Cell(grdRM.ActiveCell.Row, 12).Text = dRow.Item("ExpDate").ToString()
-            grdRM.Cell(grdRM.ActiveCell.Row, 13).Text = dRow.Item("Expiry").ToString()
-            grdRM.Cell(grdRM.ActiveCell.Row, 7).Text = 1
+            grdRM.Cell(grdRM.ActiveCell.Row, PRat).Text = dRow.Item("PRate").ToString()
+            grdRM.Cell(grdRM.ActiveCell.Row, SRat).Text = dRow.Item("SRate").ToString()
+            grdRM.Cell(grdRM.ActiveCell.Row, CRat).Text = dRow.Item("CRate").ToString()
+            grdRM.Cell(grdRM.ActiveCell.Row, EXD).Text = dRow.Item("ExpDate").ToString()
+            grdRM.Cell(grdRM.ActiveCell.Row, Exp).Text = dRow.Item("Expiry").ToString()
+            grdRM.Cell(grdRM.ActiveCell.Row, Qty).Text = 1
             CalculationP(grdRM.ActiveCell.Row)
-            grdRM.Cell(grdRM.ActiveCell.Row, 15).Text = obj.QOH("SELECT SUM([QtyIN]- [QtyOut]+[FreeQtyIn]-[FreeQtyOut]) AS Balance FROM [tblStockHistory] WHERE [BatchCode]='" & SqlText(BatchCode) & "'")
+            grdRM.Cell(grdRM.ActiveCell.Row, RSoh).Text = obj.QOH("SELECT SUM([QtyIN]- [QtyOut]+[FreeQtyIn]-[FreeQtyOut]) AS Balance FROM [tblStockHistory] WHERE [BatchCode]='" & SqlText(BatchCode) & "'")
             ' A new blank row is added only when the last row was filled, so there is always
             ' exactly one entry row at the bottom.
             If grdRM.ActiveCell.Row = grdRM.Rows - 1 Then grdRM.Rows = grdRM.Rows + 1
-            grdRM.Cell(grdRM.Rows - 1, 0).SetFocus()
+            grdRM.Cell(grdRM.Rows - 1, SNo).SetFocus()
 
         Next
     End Sub
@@ -1440,9 +1436,9 @@ Public Class frmProduction
     Private Sub dtpDate_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles dtpDate.KeyDown
         If e.KeyCode = Keys.Return Or e.KeyCode = Keys.Tab Then
             If BarCode Then
-                grdRM.Cell(grdRM.Rows - 1, 4).SetFocus()
+                grdRM.Cell(grdRM.Rows - 1, BCo).SetFocus()
             Else
-                grdRM.Cell(grdRM.Rows - 1, 5).SetFocus()
+                grdRM.Cell(grdRM.Rows - 1, ICo).SetFocus()
             End If
         End If
     End Sub
@@ -1453,7 +1449,7 @@ Public Class frmProduction
     ''' </summary>
     Private Sub grdPurchase_KeyPress(ByVal Sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles grdRM.KeyPress
         If BarCode Then
-            If grdRM.ActiveCell.Col = 4 Then
+            If grdRM.ActiveCell.Col = BCo Then
                 If e.KeyChar = " " Then
                     frmBatchSearch.MdiParent = Me.MdiParent
                     frmBatchSearch.Search(e.KeyChar, Me, "Production")
