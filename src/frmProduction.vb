@@ -437,7 +437,7 @@ Public Class frmProduction
     ''' <summary>
     ''' Handles the item-code and batch-code combos. Errors from an empty selection are ignored.
     ''' </summary>
-    Sub grd_ComboClick(ByVal Sender As Object, ByVal e As Grid.ComboClickEventArgs) Handles grdFG.ComboClick
+    Sub grdFG_ComboClick(ByVal Sender As Object, ByVal e As Grid.ComboClickEventArgs) Handles grdFG.ComboClick
 
         Try
             If grdFG.ActiveCell.Col = fICo Then
@@ -523,16 +523,16 @@ Public Class frmProduction
             If BarCode Then
                 If dr.Item("BarCodeType") = "Normal" Then
                     Dim NewBC As Integer = obj.GetBatchID("AN", "tblBatch", "Normal")
-                    Dim BatchID As Integer = 1000
-                    Dim Tempk As Integer = 0
+                    Dim BatchOffset As Integer = 1000
+                    Dim NewBatchRows As Integer = 0
                     For l As Integer = 1 To grdFG.Rows - 2
-                        If grdFG.Cell(l, NBc).Text = "True" Then Tempk = Tempk + 1
+                        If grdFG.Cell(l, NBc).Text = "True" Then NewBatchRows = NewBatchRows + 1
                     Next
-                    ' A new Normal batch code is the prefix plus 1000 + NewBC + Tempk. Tempk
-                    ' counts rows already holding a new code in this voucher, so unsaved rows get
+                    ' A new Normal batch code is the prefix plus 1000 + NewBC + NewBatchRows.
+                    ' NewBatchRows counts rows already holding a new code in this voucher, so unsaved rows get
                     ' distinct numbers. For example, NewBC 41 with two earlier new rows gives
                     ' prefix & "1043".
-                    grdFG.Cell(ActiveRow, fBCo).Text = GPrefixBatch & (BatchID + NewBC + Tempk).ToString()
+                    grdFG.Cell(ActiveRow, fBCo).Text = GPrefixBatch & (BatchOffset + NewBC + NewBatchRows).ToString()
                     grdFG.Cell(ActiveRow, NBc).Text = "True"
                     grdFG.Cell(ActiveRow, ABC).Text = NewBC
 
@@ -562,7 +562,7 @@ Public Class frmProduction
     ''' Fills the raw-material row from the item picked in the item-code combo. The SOH
     ''' here leaves out free quantities.
     ''' </summary>
-    Sub grd_ComboClickP(ByVal Sender As Object, ByVal e As Grid.ComboClickEventArgs) Handles grdRM.ComboClick
+    Sub grdRM_ComboClick(ByVal Sender As Object, ByVal e As Grid.ComboClickEventArgs) Handles grdRM.ComboClick
 
 
         Try
@@ -597,14 +597,14 @@ Public Class frmProduction
     ''' Amount = Qty × S.Rate, rounded with Math.Round's default to-even rule. For example, 2.5 ×
     ''' 10.25 = 25.625 gives 25.62 at 2 places. T.Qty = Mul × Qty.
     ''' </summary>
-    Sub CalculationS(ByVal e As Integer)
-        grdFG.Cell(e, fAmt).Text = Math.Round(Val(grdFG.Cell(e, fQty).Text) * Val(grdFG.Cell(e, fSRat).Text), GCurrencyRound)
-        grdFG.Cell(e, TQty).Text = Val(grdFG.Cell(e, Mul).Text) * Val(grdFG.Cell(e, fQty).Text)
+    Sub CalculationS(ByVal Row As Integer)
+        grdFG.Cell(Row, fAmt).Text = Math.Round(Val(grdFG.Cell(Row, fQty).Text) * Val(grdFG.Cell(Row, fSRat).Text), GCurrencyRound)
+        grdFG.Cell(Row, TQty).Text = Val(grdFG.Cell(Row, Mul).Text) * Val(grdFG.Cell(Row, fQty).Text)
         SummationS()
     End Sub
 
-    Sub CalculationP(ByVal e As Integer)
-        grdRM.Cell(e, Amt).Text = Math.Round(Val(grdRM.Cell(e, Qty).Text) * Val(grdRM.Cell(e, PRat).Text), GCurrencyRound)
+    Sub CalculationP(ByVal Row As Integer)
+        grdRM.Cell(Row, Amt).Text = Math.Round(Val(grdRM.Cell(Row, Qty).Text) * Val(grdRM.Cell(Row, PRat).Text), GCurrencyRound)
         SummationP()
     End Sub
 
@@ -633,7 +633,7 @@ Public Class frmProduction
 
     End Sub
 
-    Private Sub grd_KeyDown(ByVal Sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles grdFG.KeyDown
+    Private Sub grdFG_KeyDown(ByVal Sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles grdFG.KeyDown
         If grdFG.ActiveCell.Col = fICo Then
             If e.KeyCode = Keys.F3 Then
                 Dim fm As New frmItem
@@ -671,7 +671,7 @@ Public Class frmProduction
     ''' With advanced search, a letter or digit in the item-code column opens the item search,
     ''' passing that first character.
     ''' </summary>
-    Private Sub grdSales_KeyPress(ByVal Sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles grdFG.KeyPress
+    Private Sub grdFG_KeyPress(ByVal Sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles grdFG.KeyPress
         Try
             If AdvancedSearch Then
                 If grdFG.ActiveCell.Col = fICo Then
@@ -689,7 +689,7 @@ Public Class frmProduction
         End Try
     End Sub
 
-    Private Sub grd_KeyDownP(ByVal Sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles grdRM.KeyDown
+    Private Sub grdRM_KeyDown(ByVal Sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles grdRM.KeyDown
 
         If e.KeyCode = Keys.F8 Then
             If grdRM.ActiveCell.Row > 0 And grdRM.ActiveCell.Row < grdRM.Rows - 1 Then
@@ -699,14 +699,14 @@ Public Class frmProduction
         End If
 
     End Sub
-    Private Sub grd_KeyUp(ByVal Sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles grdFG.KeyUp
+    Private Sub grdFG_KeyUp(ByVal Sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles grdFG.KeyUp
 
         ' Any key in Mul, Qty or S.Rate recalculates the row.
         If grdFG.ActiveCell.Col = fQty Or grdFG.ActiveCell.Col = fSRat Or grdFG.ActiveCell.Col = Mul Then CalculationS(grdFG.ActiveCell.Row)
 
     End Sub
 
-    Private Sub grd_KeyUpP(ByVal Sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles grdRM.KeyUp
+    Private Sub grdRM_KeyUp(ByVal Sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles grdRM.KeyUp
 
         If grdRM.ActiveCell.Col = Qty Or grdRM.ActiveCell.Col = PRat Then CalculationP(grdRM.ActiveCell.Row)
 
@@ -744,7 +744,7 @@ Public Class frmProduction
 
 #Region "Key Down for Focus Setting"
 
-    Private Sub SF_KeyDown1(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtVchNo.KeyDown
+    Private Sub txtVchNo_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtVchNo.KeyDown
         SetFocus(e)
     End Sub
 
@@ -756,7 +756,6 @@ Public Class frmProduction
             If Not CheckPermission("Production", modPrevent.CREATE) Then Exit Sub
         End If
 
-        Dim MFlg1 As Boolean = False 'Flag Data Error
         Dim ZQty As Boolean = False 'Flag for Zero Qty
         Dim IdFlg As Boolean = False 'Flag for ID 
         Dim BatchFlg As Boolean = False
@@ -820,11 +819,9 @@ Public Class frmProduction
                     MsgBox("Negative Stock is not allowed;Item Name ='" & grdRM.Cell(i, INa).Text & "' Serial No:" & (i).ToString())
                     Exit Sub
                 Else
-                    If Not MFlg1 Then
-                        If Val(grdRM.Cell(i, RSoh).Text) - Val(grdRM.Cell(i, Qty).Text) < 0 Then
-                            MsgBox("Stock is not enough;Item Name ='" & grdRM.Cell(i, INa).Text & "' Serial No:" & (i).ToString())
-                            Exit Sub
-                        End If
+                    If Val(grdRM.Cell(i, RSoh).Text) - Val(grdRM.Cell(i, Qty).Text) < 0 Then
+                        MsgBox("Stock is not enough;Item Name ='" & grdRM.Cell(i, INa).Text & "' Serial No:" & (i).ToString())
+                        Exit Sub
                     End If
                 End If
 
@@ -832,7 +829,7 @@ Public Class frmProduction
         End If
 
         If BarCode Then
-            Dim BatchID As Integer = 999
+            Dim BatchOffset As Integer = 999
             Dim NewBC As Integer = obj.GetBatchID("AN", "tblBatch", "Normal")
 
             ' Before saving, each Normal row whose code is not yet in tblBatch is renumbered in
@@ -845,8 +842,8 @@ Public Class frmProduction
                     If bExist Then
                         grdFG.Cell(k, NBc).Text = "False"
                     Else
-                        BatchID = BatchID + 1
-                        grdFG.Cell(k, fBCo).Text = GPrefixBatch & (NewBC + BatchID).ToString()
+                        BatchOffset = BatchOffset + 1
+                        grdFG.Cell(k, fBCo).Text = GPrefixBatch & (NewBC + BatchOffset).ToString()
                     End If
                 End If
             Next
@@ -883,10 +880,10 @@ Public Class frmProduction
                 ' The stored AN and the displayed VchNo are read again here, so the number shown
                 ' during entry can change at save.
                 VchID = obj.GetMaxID("VchId", "tblProduction")
-                Dim Bitl As Integer = obj.GetMaxID("AN", "tblProduction")
-                txtVchNo.Text = Bitl.ToString()
+                Dim NewVchNo As Integer = obj.GetMaxID("AN", "tblProduction")
+                txtVchNo.Text = NewVchNo.ToString()
 
-                sqry = "INSERT INTO [tblProduction] ([VchId],[VchNo],[AN],[VchDate],[QtyIN],[QtyOut],[Amount],[Narration],[SalesManId],[SalesMan],[UserId],[Date]) VALUES  (" & VchID & ",'" & SqlText(txtVchNo.Text) & "'," & Bitl & ",'" & dtpDate.Value.Date & "'," & Val(lblQtyIn.Text) & "," & Val(lblQtyOut.Text) & "," & Val(lblTotal.Text) & ",'" & SqlText(txtNarration.Text) & "'," & CType(cboSalesMan.SelectedItem, ValueDescriptionPair).Value & ",'" & SqlText(cboSalesMan.Text) & "'," & UserID & ",'" & Date.Now & "')"
+                sqry = "INSERT INTO [tblProduction] ([VchId],[VchNo],[AN],[VchDate],[QtyIN],[QtyOut],[Amount],[Narration],[SalesManId],[SalesMan],[UserId],[Date]) VALUES  (" & VchID & ",'" & SqlText(txtVchNo.Text) & "'," & NewVchNo & ",'" & dtpDate.Value.Date & "'," & Val(lblQtyIn.Text) & "," & Val(lblQtyOut.Text) & "," & Val(lblTotal.Text) & ",'" & SqlText(txtNarration.Text) & "'," & CType(cboSalesMan.SelectedItem, ValueDescriptionPair).Value & ",'" & SqlText(cboSalesMan.Text) & "'," & UserID & ",'" & Date.Now & "')"
             End If
 
             If obj.ExecuteQuery(sqry) = 0 Then MdFlg = True
@@ -1007,7 +1004,7 @@ Public Class frmProduction
 
     End Sub
 
-    Private Sub frmSales_Resize(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Resize
+    Private Sub frmProduction_Resize(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Resize
         If Me.WindowState = FormWindowState.Minimized Then Exit Sub
 
         ' The form size comes from the screen, not the drag. Each Resize sets it again.
@@ -1167,7 +1164,7 @@ Public Class frmProduction
         End If
         ' The output file is created before the template is checked, so a missing template still
         ' writes an empty file and sends it to the printer.
-        Dim fInvoice As StreamWriter = New StreamWriter(DataDir & "\BarcodePrint.txt")
+        Dim fBarcode As StreamWriter = New StreamWriter(DataDir & "\BarcodePrint.txt")
         If File.Exists(filename) Then
             Dim lines() As String = File.ReadAllLines(filename)
 
@@ -1279,25 +1276,25 @@ Public Class frmProduction
                         n = n + 1
                     Next
 
-                    fInvoice.WriteLine(p.ToString())
+                    fBarcode.WriteLine(p.ToString())
                 Next
             Next
         End If
 
-        fInvoice.Close()
-        fInvoice.Dispose()
+        fBarcode.Close()
+        fBarcode.Dispose()
         Dim lineprinter As New clsLinePrinter
         lineprinter.BillPrint(cboPrinter.Text, DataDir & "\BarcodePrint.txt")
     End Sub
 
-    Private Sub grd_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles grdFG.MouseClick
+    Private Sub grdFG_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles grdFG.MouseClick
     End Sub
 
     Private Sub HideMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         grdFG.Column(grdFG.ActiveCell.Col).Visible = False
     End Sub
 
-    Private Sub grd_MouseDoubleClickS(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles grdFG.MouseDoubleClick
+    Private Sub grdFG_MouseDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles grdFG.MouseDoubleClick
         ' Rows without an item id are ignored.
         If grdFG.ActiveCell.Col = fINa Then
             Dim ID As Integer = Val(grdFG.Cell(grdFG.ActiveCell.Row, IId).Text)
@@ -1311,7 +1308,7 @@ Public Class frmProduction
         End If
     End Sub
 
-    Private Sub grd_MouseDoubleClickP(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles grdRM.MouseDoubleClick
+    Private Sub grdRM_MouseDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles grdRM.MouseDoubleClick
 
     End Sub
 
@@ -1330,13 +1327,13 @@ Public Class frmProduction
     ''' The guards skip empty cells, rows being loaded from a saved voucher, and the header row.
     ''' Only the batch-code column triggers a lookup.
     ''' </summary>
-    Private Sub grdPurchase_CellChange(ByVal Sender As Object, ByVal e As Grid.CellChangeEventArgs) Handles grdRM.CellChange
+    Private Sub grdRM_CellChange(ByVal Sender As Object, ByVal e As Grid.CellChangeEventArgs) Handles grdRM.CellChange
 
         If Trim(grdRM.Cell(e.Row, e.Col).Text) = "" Then Exit Sub
         If flgLoad Then Exit Sub
         If e.Row = 0 Then Exit Sub
         If e.Col = BCo Then
-            BachLoad(grdRM.Cell(e.Row, BCo).Text)
+            BatchLoad(grdRM.Cell(e.Row, BCo).Text)
         End If
     End Sub
 
@@ -1350,7 +1347,7 @@ Public Class frmProduction
     ''' amount and SOH are worked out for that quantity. Stock on hand here counts free quantities
     ''' as well.
     ''' </summary>
-    Sub BachLoad(ByVal BatchCode As String)
+    Sub BatchLoad(ByVal BatchCode As String)
 
         Dim ds As New DataSet
         Dim sqry As String = "SELECT [tblBatch].[BatchId],[tblItemMaster].[BarCodeType],[tblBatch].[BatchCode],[tblItemMaster].[ItemID],[tblItemMaster].[ItemCode],[tblItemMaster].[ItemName],[tblBatch].[PRate],[tblBatch].[CRate],[tblBatch].[SRate],[tblBatch].[MRP],[tblItemMaster].[SIncl],[tblBatch].[ExpDate],[tblItemMaster].[Expiry] FROM [tblBatch],[tblItemMaster] WHERE [tblBatch].[ItemID]=[tblItemMaster].[ItemID] AND [tblBatch].[BatchCode]='" & SqlText(BatchCode) & "'"
@@ -1447,7 +1444,7 @@ Public Class frmProduction
     ''' Space in the batch-code column opens the batch search. The chosen code comes back through
     ''' BatchSearchLoad.
     ''' </summary>
-    Private Sub grdPurchase_KeyPress(ByVal Sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles grdRM.KeyPress
+    Private Sub grdRM_KeyPress(ByVal Sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles grdRM.KeyPress
         If BarCode Then
             If grdRM.ActiveCell.Col = BCo Then
                 If e.KeyChar = " " Then
