@@ -57,7 +57,7 @@ Public Class frmStockHistory
     ''' KeyPreview is on, so Escape and F5 reach the form from any control. F5 passes its
     ''' KeyEventArgs as the EventArgs of btnShow_Click.
     ''' </summary>
-    Private Sub frmReports_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
+    Private Sub frmStockHistory_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
         If e.KeyCode = Keys.Escape Then Me.Close()
         If e.KeyCode = Keys.F5 Then btnShow_Click(sender, e)
         ' Under Mono an editable combo box hands its key to the form a second time unless it is handled.
@@ -69,18 +69,17 @@ Public Class frmStockHistory
     ''' </summary>
     Public Sub LoadWindow(ByVal Query As String, ByVal rptTitle As String, Optional ByVal clmnWidth As String = "", Optional ByVal clmnSum As String = "")
         Try
-            Dim dt As New DataSet
-            dt = obj.ExcuteSelectQuery(Query)
+            Dim ds As DataSet = obj.ExcuteSelectQuery(Query)
             ''''''''''''''''''''''''''''''''#Fill grid start#''''''''''''''''''''''''''''''''''''''''''
             grd.Cols = 2
             ' Grid column 0 is fixed, so data column i goes to grid column i + 1. Starting at 2
             ' and adding one per data column leaves one empty column at the end. Example: 12 data
             ' columns give Cols 14.
-            For iCol As Integer = 0 To dt.Tables(0).Columns.Count - 1
-                grd.Cell(0, iCol + 1).Text = dt.Tables(0).Columns(iCol).Caption
+            For iCol As Integer = 0 To ds.Tables(0).Columns.Count - 1
+                grd.Cell(0, iCol + 1).Text = ds.Tables(0).Columns(iCol).Caption
                 Dim grfx As Graphics = Me.CreateGraphics()
                 Dim ft As New Font(grd.Font.Name, grd.Font.Size, FontStyle.Bold)
-                Dim mySize As SizeF = grfx.MeasureString(dt.Tables(0).Columns(iCol).Caption, ft)
+                Dim mySize As SizeF = grfx.MeasureString(ds.Tables(0).Columns(iCol).Caption, ft)
                 grfx.Dispose() : ft.Dispose()
                 ' Captions are measured in bold with 10 pixels of padding. This step only ever
                 ' widens a column, never narrows it.
@@ -89,11 +88,11 @@ Public Class frmStockHistory
                 End If
                 ' Types are compared by name. Only Decimal and Double columns get "0.00", right
                 ' alignment and a total; integer columns are shown as plain text and not totalled.
-                If dt.Tables(0).Columns(iCol).DataType.ToString = "System.Decimal" Or dt.Tables(0).Columns(iCol).DataType.ToString = "System.Double" Then
+                If ds.Tables(0).Columns(iCol).DataType.ToString = "System.Decimal" Or ds.Tables(0).Columns(iCol).DataType.ToString = "System.Double" Then
                     grd.Column(iCol + 1).Alignment = (FlexCell.AlignmentEnum.MiddleRight)
                     grd.Column(iCol + 1).FormatString = "0.00"
                 End If
-                If dt.Tables(0).Columns(iCol).DataType.ToString = "System.DateTime" Then grd.Column(iCol + 1).FormatString = "dd-MMM-yyyy"
+                If ds.Tables(0).Columns(iCol).DataType.ToString = "System.DateTime" Then grd.Column(iCol + 1).FormatString = "dd-MMM-yyyy"
                 grd.Cols += 1
             Next
             For i As Integer = 1 To grd.Cols - 1
@@ -105,9 +104,9 @@ Public Class frmStockHistory
                 ' clmnWidth is a comma list of grid column numbers, where 1 is the first data
                 ' column, and each listed column is set to 200. A non-numeric entry throws and the
                 ' error ends up in the message box.
-                Dim clmnBool() As String = clmnWidth.Split(",")
-                For i As Integer = 0 To clmnBool.Length - 1
-                    Dim clmn As Integer = clmnBool(i)
+                Dim clmns() As String = clmnWidth.Split(",")
+                For i As Integer = 0 To clmns.Length - 1
+                    Dim clmn As Integer = clmns(i)
                     grd.Column(clmn).Width = 200
                 Next
             End If
@@ -115,7 +114,7 @@ Public Class frmStockHistory
             ''''''''''''''''''''''''''''''''#Records start#''''''''''''''''''''''''''''''''''''
             ''''''''''''''''''''''''''''''''#Searching Starting#''''''''''''''''''''''''''''''''
             Dim dtTotalRows As Integer
-            dtTotalRows = dt.Tables(0).Rows.Count
+            dtTotalRows = ds.Tables(0).Rows.Count
             pb.Visible = True
             lblStatus.Visible = True
             pb.Maximum = dtTotalRows
@@ -123,22 +122,22 @@ Public Class frmStockHistory
             grd.Rows = 2
 
             grd.Rows = grd.Rows + dtTotalRows
-            Dim ReacordCounter As Integer = 0
+            Dim RecordCounter As Integer = 0
             Dim iRow As Integer
-            For iRow = 0 To dt.Tables(0).Rows.Count - 1
-                For iCol As Integer = 0 To dt.Tables(0).Columns.Count - 1
-                    If Not (IsDBNull(dt.Tables(0).Rows(iRow).Item(iCol))) Then
-                        grd.Cell(iRow + 1, iCol + 1).Text = dt.Tables(0).Rows(iRow).Item(iCol).ToString
+            For iRow = 0 To ds.Tables(0).Rows.Count - 1
+                For iCol As Integer = 0 To ds.Tables(0).Columns.Count - 1
+                    If Not (IsDBNull(ds.Tables(0).Rows(iRow).Item(iCol))) Then
+                        grd.Cell(iRow + 1, iCol + 1).Text = ds.Tables(0).Rows(iRow).Item(iCol).ToString
                     End If
                 Next
                 lblStatus.Text = "Records : " & (iRow + 1).ToString & "/" & dtTotalRows.ToString
                 pb.Value = pb.Value + 1
-                ReacordCounter += 1
+                RecordCounter += 1
                 ' DoEvents every 100 rows keeps the window and progress bar painting. It also lets
                 ' other events, another F5 among them, run in the middle of this fill.
-                If ReacordCounter = 100 Then
+                If RecordCounter = 100 Then
                     Application.DoEvents()
-                    ReacordCounter = 0
+                    RecordCounter = 0
                 End If
             Next
             pb.Visible = False
@@ -149,16 +148,16 @@ Public Class frmStockHistory
             iRow += 1
             grd.Rows = grd.Rows + 2
 
-            For col = 0 To dt.Tables(0).Columns.Count - 1
-                If dt.Tables(0).Columns(col).DataType.ToString = "System.Decimal" Or dt.Tables(0).Columns(col).DataType.ToString = "System.Double" Then
-                    For row = 0 To dt.Tables(0).Rows.Count - 1
+            For col = 0 To ds.Tables(0).Columns.Count - 1
+                If ds.Tables(0).Columns(col).DataType.ToString = "System.Decimal" Or ds.Tables(0).Columns(col).DataType.ToString = "System.Double" Then
+                    For row = 0 To ds.Tables(0).Rows.Count - 1
                         ' Val reads an empty cell as 0, so the total starts from zero and NULLs
                         ' add nothing. The running sum is kept as cell text and rounded to two
                         ' places only at the end. Example: 12.5, NULL and 7.25 total "19.75".
-                        If IsDBNull(dt.Tables(0).Rows(row).Item(col)) Then
+                        If IsDBNull(ds.Tables(0).Rows(row).Item(col)) Then
                             grd.Cell(iRow, col + 1).Text = Val(grd.Cell(iRow, col + 1).Text) + 0
                         Else
-                            grd.Cell(iRow, col + 1).Text = Val(grd.Cell(iRow, col + 1).Text) + Val(dt.Tables(0).Rows(row).Item(col))
+                            grd.Cell(iRow, col + 1).Text = Val(grd.Cell(iRow, col + 1).Text) + Val(ds.Tables(0).Rows(row).Item(col))
                         End If
                     Next
                     grd.Cell(iRow, col + 1).FontBold = True
@@ -492,9 +491,9 @@ Public Class frmStockHistory
             ''''''''''''''''''''''''''''''''#Fill grid end#''''''''''''''''''''''''''''''''''''''''''
             ''''''''''''''''''''''''''''''''#Column width start#''''''''''''''''''''''''''''''''''''
             If clmnWidth <> "" Then
-                Dim clmnBool() As String = clmnWidth.Split(",")
-                For i As Integer = 0 To clmnBool.Length - 1
-                    Dim clmn As Integer = clmnBool(i)
+                Dim clmns() As String = clmnWidth.Split(",")
+                For i As Integer = 0 To clmns.Length - 1
+                    Dim clmn As Integer = clmns(i)
                     grd.Column(clmn).Width = 200
                 Next
             End If
@@ -506,7 +505,7 @@ Public Class frmStockHistory
             lblStatus.Visible = True
             pb.Maximum = dtTotalRows
             pb.Value = 0
-            Dim ReacordCounter As Integer = 0
+            Dim RecordCounter As Integer = 0
             grd.Rows = 2
             Dim iRow As Integer
             For iRow = 0 To dt.Rows.Count - 1
@@ -523,10 +522,10 @@ Public Class frmStockHistory
                 grd.Rows = grd.Rows + 1
                 lblStatus.Text = "Records : " & (iRow + 1).ToString & "/" & dtTotalRows.ToString
                 pb.Value = pb.Value + 1
-                ReacordCounter += 1
-                If ReacordCounter = 100 Then
+                RecordCounter += 1
+                If RecordCounter = 100 Then
                     Application.DoEvents()
-                    ReacordCounter = 0
+                    RecordCounter = 0
                 End If
             Next
             pb.Visible = False
@@ -591,11 +590,11 @@ Public Class frmStockHistory
     Private Sub ExcelToolStripButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ExcelToolStripButton.Click
         Try
             Dim dirPath As String
-            Dim FolderBrowserDialog1 As New SaveFileDialog
-            FolderBrowserDialog1.Filter = "Excel files (*.XLS)|*.xls"
-            FolderBrowserDialog1.FileName = "StockHistory"
-            If FolderBrowserDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then
-                dirPath = FolderBrowserDialog1.FileName
+            Dim SaveFileDialog1 As New SaveFileDialog
+            SaveFileDialog1.Filter = "Excel files (*.XLS)|*.xls"
+            SaveFileDialog1.FileName = "StockHistory"
+            If SaveFileDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then
+                dirPath = SaveFileDialog1.FileName
                 grd.ExportToExcel(dirPath, True, False)
             End If
         Catch ex As Exception
@@ -605,11 +604,11 @@ Public Class frmStockHistory
     Private Sub PDFToolStripButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PDFToolStripButton.Click
         Try
             Dim dirPath As String
-            Dim FolderBrowserDialog1 As New SaveFileDialog
-            FolderBrowserDialog1.Filter = "PDF files (*.PDF)|*.pdf"
-            FolderBrowserDialog1.FileName = "StockHistory"
-            If FolderBrowserDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then
-                dirPath = FolderBrowserDialog1.FileName
+            Dim SaveFileDialog1 As New SaveFileDialog
+            SaveFileDialog1.Filter = "PDF files (*.PDF)|*.pdf"
+            SaveFileDialog1.FileName = "StockHistory"
+            If SaveFileDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then
+                dirPath = SaveFileDialog1.FileName
                 ' These page settings stay on the grid and also apply to later output.
                 grd.PageSetup.CenterHorizontally = True
                 grd.PageSetup.PrintFixedRow = True
