@@ -9,9 +9,9 @@ Public Class frmDescList
         Dim Rollback As Boolean
         Try
             If EditMode = True Then
-                If CheckPermission("List", 2) = False Then Exit Sub
+                If CheckPermission("List", modPrevent.EDIT) = False Then Exit Sub
             Else
-                If CheckPermission("List", 1) = False Then Exit Sub
+                If CheckPermission("List", modPrevent.CREATE) = False Then Exit Sub
                 If obj.isExist("SELECT [List] FROM [tblList] WHERE [List] ='" & txtList.Text.Replace("'", "''") & "'") = True Then
                     MsgBox("List already Exist")
                     Exit Sub
@@ -47,7 +47,7 @@ Public Class frmDescList
         End Try
     End Sub
 
-    Private Sub frmList_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmDescList_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim ds As DataSet
         Dim dr As DataRow
         Try
@@ -70,7 +70,7 @@ Public Class frmDescList
         End Try
     End Sub
 
-    Private Sub frmList_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
+    Private Sub frmDescList_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
         Dim myLeft, myTop, mySizeWidth, mySizeHeight As Double
         mySizeHeight = frmMain.Size.Height
         mySizeWidth = frmMain.Size.Width
@@ -82,7 +82,7 @@ Public Class frmDescList
         Me.Top = myTop
     End Sub
 
-    Private Sub frmList_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
+    Private Sub frmDescList_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
         ' Works because KeyPreview is set, so the form sees F2 and Escape before the text box
         ' does.
         If e.KeyCode = Keys.F2 Then btnSave_Click(sender, e)
@@ -95,7 +95,7 @@ Public Class frmDescList
         RefId = _RefId
         objItem = _objItem
     End Sub
-    Private Sub txtArea_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtList.KeyDown
+    Private Sub txtList_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtList.KeyDown
         SetFocus(e)
     End Sub
 

@@ -57,9 +57,9 @@ Public Class frmLedger
     Private Sub btnSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSave.Click
         Try
             If EditMode Then
-                If CheckPermission("Ledger", 2) = False Then Exit Sub
+                If CheckPermission("Ledger", modPrevent.EDIT) = False Then Exit Sub
             Else
-                If CheckPermission("Ledger", 1) = False Then Exit Sub
+                If CheckPermission("Ledger", modPrevent.CREATE) = False Then Exit Sub
                 ' Only new ledgers are checked for an existing name.
                 If obj.isExist("SELECT [LedgerName] FROM [tblLedger] WHERE [LedgerName] ='" & Replace(txtLedger.Text, "'", "''") & "'") Then
                     MsgBox("Ledger already Exist")
@@ -198,9 +198,9 @@ Public Class frmLedger
         If chkCreditor.Checked = True Then DrCr = "[AmountD]" : DrCr1 = "[AmountC]" Else DrCr = "[AmountC]" : DrCr1 = "[AmountD]"
 
         Dim IsPurchaseSaleReturn As Integer = 0
-        Dim LId As Integer = Val(DirectCast(cboAccountGroup.SelectedItem, ValueDescriptionPair).Value)
+        Dim GroupID As Integer = Val(DirectCast(cboAccountGroup.SelectedItem, ValueDescriptionPair).Value)
         ' Group value 17 sets [Set] to 1 on the first row. The second row always writes 0.
-        If LId = 17 Then
+        If GroupID = 17 Then
             IsPurchaseSaleReturn = 1
         End If
 
