@@ -1349,7 +1349,7 @@ Public Class frmProduction
     ''' </summary>
     Sub BatchLoad(ByVal BatchCode As String)
 
-        Dim ds As New DataSet
+        Dim ds As DataSet
         Dim sqry As String = "SELECT [tblBatch].[BatchId],[tblItemMaster].[BarCodeType],[tblBatch].[BatchCode],[tblItemMaster].[ItemID],[tblItemMaster].[ItemCode],[tblItemMaster].[ItemName],[tblBatch].[PRate],[tblBatch].[CRate],[tblBatch].[SRate],[tblBatch].[MRP],[tblItemMaster].[SIncl],[tblBatch].[ExpDate],[tblItemMaster].[Expiry] FROM [tblBatch],[tblItemMaster] WHERE [tblBatch].[ItemID]=[tblItemMaster].[ItemID] AND [tblBatch].[BatchCode]='" & SqlText(BatchCode) & "'"
         ds = obj.ExcuteSelectQuery(sqry)
 
