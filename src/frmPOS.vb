@@ -10,8 +10,9 @@ Public Class frmPOS
         ' A bill to the CASH ledger is paid in cash only: the "Cash" mode locks card and UPI.
         Dim Mode As String = "Credit"
         If txtParty.Text = "CASH" Then Mode = "Cash"
-        Dim cd As New frmCashDesk
-        cd.LoadWindow(Val(lblTotal.Text), isCashDesk, Mode, Me, Val(lblCash.Text), Val(lblCardAmount.Text), Val(lblBalance.Text), Val(lblUPIAmount.Text))
-        cd.ShowDialog()
+        Using cd As New frmCashDesk
+            cd.LoadWindow(Val(lblTotal.Text), isCashDesk, Mode, Me, Val(lblCash.Text), Val(lblCardAmount.Text), Val(lblBalance.Text), Val(lblUPIAmount.Text))
+            cd.ShowDialog()
+        End Using
     End Sub
 End Class

@@ -107,8 +107,9 @@ Public Class VoucherTests
         Exec("INSERT INTO [tblLedger] ([LedgerId],[LedgerName],[AccountGroupID],[AccountGroup]) VALUES (102,'CANARA BANK',16,'BANK ACCOUNTS')")
         LMRowsAdd(102, "CANARA BANK", "CANARA BANK", 16, "BANK ACCOUNTS")
         Dim fm As frmPOS = OpenPOS(3)
-        Dim Banks As String = "", Balance As String = "", OpenWhenShort, Closed As Boolean
+        Dim Banks As String = "", Balance As String = "", OpenWhenShort, Closed As Boolean, Desk As frmCashDesk = Nothing
         CashDesk(fm, Sub(cd)
+                         Desk = cd
                          AddHandler cd.FormClosing, Sub() Closed = True
                          Banks = String.Join(",", cd.cboBank.Items.Cast(Of Object)())
                          cd.txtCashAmt.Text = "60"
@@ -125,6 +126,7 @@ Public Class VoucherTests
         Assert.IsTrue(OpenWhenShort)
         CollectionAssert.AreEqual({"Please don't enter less Amount than Bill Amount"}, Messages)
         Assert.IsTrue(Closed)
+        Assert.IsTrue(Desk.IsDisposed)
         Assert.AreEqual({"60.00", "30.00", "10.00", "CANARA BANK", "0.00"}, {fm.lblCash.Text, fm.lblCardAmount.Text, fm.lblUPIAmount.Text, fm.lblBankLedger.Text, fm.lblBalance.Text})
         Assert.AreEqual("102", fm.lblBankLedger.Tag)
         Assert.IsTrue(fm.isCashDesk)
